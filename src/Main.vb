@@ -841,6 +841,19 @@ Public Class Main
     End Sub
 
     '=====================================================================
+    ' グループ GroupNumber のコンボボックスで CfgOrder 番目の項目を選択する
+    '=====================================================================
+    Private Function SortCB(ByVal GroupNumber As Integer, ByVal CfgOrder As Integer) As Boolean
+
+        If GroupNumber < 1 Or GroupNumber > 47 Then Return False
+        If CfgOrder < 0 Or CfgOrder >= CB(GroupNumber - 1).Items.Count Then Return False
+
+        CB(GroupNumber - 1).SelectedIndex = CfgOrder
+        Return True
+
+    End Function
+
+    '=====================================================================
     ' config name の設定から値を設定する
     '=====================================================================
     Private Sub CalcConfigValue(ByVal コンフィグビット名 As String)
