@@ -57,27 +57,9 @@ Module FileIO
                                         MainH.CodeInHex(dAddress) = bBuffer
                                     End If
                                     If dAddress >= (MainH.UserIDadr * 2) And dAddress < (MainH.UserIDadr + MainH.UserIDsize) * 2 Then
-                                        ' User ID bytes are stored swapped within each word: the
-                                        ' even (low) byte goes to the odd index. This way
-                                        ' UserID(0)*256+UserID(1) below yields the word.
-                                        Select Case dAddress
-                                            Case MainH.UserIDadr * 2 + 0
-                                                MainH.UserID(1) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 1
-                                                MainH.UserID(0) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 2
-                                                MainH.UserID(3) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 3
-                                                MainH.UserID(2) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 4
-                                                MainH.UserID(5) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 5
-                                                MainH.UserID(4) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 6
-                                                MainH.UserID(7) = bBuffer
-                                            Case MainH.UserIDadr * 2 + 7
-                                                MainH.UserID(6) = bBuffer
-                                        End Select
+                                        ' Each user ID byte keeps its own index: UserID(2k) is the
+                                        ' low byte and UserID(2k+1) the high byte of ID word k.
+                                        MainH.UserID(dAddress - MainH.UserIDadr * 2) = bBuffer
                                     End If
                                     ' Only the low byte of Config1 marks the config as present.
                                     ' This lets a Config1 of zero be told apart from one missing
@@ -136,10 +118,10 @@ Module FileIO
 
             ' Each word is high*256+low, cut to 14 bits. For example, FFh and FFh give FFFFh,
             ' which becomes 3FFFh.
-            UserID1_Hex = (CInt(UserID(0)) * 256 + CInt(UserID(1))) And &H3FFF
-            UserID2_Hex = (CInt(UserID(2)) * 256 + CInt(UserID(3))) And &H3FFF
-            UserID3_Hex = (CInt(UserID(4)) * 256 + CInt(UserID(5))) And &H3FFF
-            UserID4_Hex = (CInt(UserID(6)) * 256 + CInt(UserID(7))) And &H3FFF
+            UserID1_Hex = (CInt(UserID(1)) * 256 + CInt(UserID(0))) And &H3FFF
+            UserID2_Hex = (CInt(UserID(3)) * 256 + CInt(UserID(2))) And &H3FFF
+            UserID3_Hex = (CInt(UserID(5)) * 256 + CInt(UserID(4))) And &H3FFF
+            UserID4_Hex = (CInt(UserID(7)) * 256 + CInt(UserID(6))) And &H3FFF
             UserID1 = UserID1_Hex
             UserID2 = UserID2_Hex
             UserID3 = UserID3_Hex
