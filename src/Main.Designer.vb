@@ -774,6 +774,7 @@ Partial Class Main
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.PaleTurquoise
         Me.ClientSize = New System.Drawing.Size(506, 452)
+        Me.ContextMenuStrip = Me.CMenuFile
         Me.Controls.Add(Me.ToolStripDev)
         Me.Controls.Add(Me.TableLayoutPanel)
         Me.Controls.Add(Me.TabControl)
