@@ -1761,8 +1761,8 @@ Public Class Main
         '----------------------------------------------
         ' 書き込まれていたデータを再表示
         '----------------------------------------------
-        Code = CodeInDev
-        EEData = EEDataInDev
+        Code = CodeInDev.Clone()
+        EEData = EEDataInDev.Clone()
 
         ' Each config word is rebuilt from its two bytes: CfgH &H3F and CfgL &HE4 give &H3FE4.
         Config1 = CfgH(0) * &H100 + CfgL(0)
@@ -2158,8 +2158,9 @@ Public Class Main
             If Not ReadEeprom14() Then Exit Sub
         End If
         '----------------------------------------------
-        Code = CodeInDev
-        EEData = EEDataInDev
+        ' Copies, so that the next read of the device leaves the buffer as it is.
+        Code = CodeInDev.Clone()
+        EEData = EEDataInDev.Clone()
 
         Config1 = CfgH(0) * &H100 + CfgL(0)
         Config2 = CfgH(1) * &H100 + CfgL(1)
