@@ -54,9 +54,11 @@ Public Class ProgrammerTests
                 Window.ButtonVerify.PerformClick()
                 Assert.StartsWith("PIC16F1827 の照合エラー！", Window.Info.Text)
 
-                ' After a read the buffer holds what was read, and Verify compares it with the chip.
+                ' After a read the buffer holds what was read: erased but for the configuration words,
+                ' the chip no longer matches it.
                 Window.ButtonRead.PerformClick()
                 Window.ButtonErase.PerformClick()
+                Window.bWriteConfigWord.PerformClick()
                 Window.ButtonVerify.PerformClick()
                 Assert.StartsWith("PIC16F1827 の照合エラー！", Window.Info.Text)
             End Sub)
