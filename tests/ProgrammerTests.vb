@@ -30,6 +30,18 @@ Public Class ProgrammerTests
     End Sub
 
     <Fact>
+    Public Sub TheJDMProgrammerWantsASerialPortFirst()
+        Run(Sub()
+                Restart()
+                Window.Menu_JDM.PerformClick()
+                DeviceItem("PIC16F1827").PerformClick()
+                Assert.Equal("PIC16F1827 が選択されました。" & vbCrLf & "シリアルポートを選択してください。", Window.Info.Text)
+                Window.ButtonRead.PerformClick()
+                Assert.Equal("シリアルポートが指定されていません。", Window.Info.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ReadShowsWhatWasWritten()
         Run(Sub()
                 WriteSample()
