@@ -240,19 +240,31 @@ Module FileIO
                 End If
             Next
 
+            Dim aaa As Integer = 0
+            ' User IDs above word 32767 lie past 64 KB, so the upper address 1 is set. Then 8000h
+            ' words are subtracted from the EEPROM, config and user ID addresses, so all must sit in
+            ' that same segment.
+            If UserIDadr > 32767 Then
+                PrintLine(1, ":020000040001F9")
+                aaa = &H8000
+            Else
+                aaa = 0
+            End If
+
             If DataSize > 0 Then
                 ' Eight data bytes per record, each padded with a 00 high byte, make 16 HEX bytes.
-                ' Records start at byte address 16896 (4200h) and advance by two per data byte.
+                ' Records start at byte address (DataMemAdr - aaa) * 2, where ImportHexFile reads them
+                ' (4200h for the PIC16F84A), and advance by two per data byte.
                 For address = 0 To DataSize Step 8
                     ByteCount = "10"
                     recordtype = "00"
                     LineString = ""
                     dataline = ""
                     cs = "" : chksum = 0
-                    csaddress = Dec2Hex(address * 2 + 16896, 4)
+                    csaddress = Dec2Hex(address * 2 + (DataMemAdr - aaa) * 2, 4)
 
                     LineString = ":" & ByteCount & csaddress & recordtype
-                    chksum = CType("&H" & ByteCount, Integer) + (Int((address * 2 + 16896) / 256) And 255) + (address * 2 + 16896 And 255) + CType("&H" & recordtype, Integer)
+                    chksum = CType("&H" & ByteCount, Integer) + (Int((address * 2 + (DataMemAdr - aaa) * 2) / 256) And 255) + (address * 2 + (DataMemAdr - aaa) * 2 And 255) + CType("&H" & recordtype, Integer)
                     For i = 0 To 7
                         dataline = dataline + Dec2Hex(Val(EEData(address + i)), 2) + "00"
                         chksum = chksum + EEData(address + i)
@@ -266,17 +278,6 @@ Module FileIO
                         PrintLine(1, LineString)
                     End If
                 Next
-            End If
-
-            Dim aaa As Integer = 0
-            ' User IDs above word 32767 lie past 64 KB, so the upper address 1 is set. Then 8000h
-            ' words are subtracted from the config and user ID addresses, so both must sit in that
-            ' same segment.
-            If UserIDadr > 32767 Then
-                PrintLine(1, ":020000040001F9")
-                aaa = &H8000
-            Else
-                aaa = 0
             End If
 
             ByteCount = "02"

@@ -40,7 +40,7 @@ Public Class HexFileTests
                 Ready()
                 Open(saved)
                 Assert.Equal(saved, Window.LabelHexFileName.Text)
-                Assert.Equal({"3001", "0086", "2802", "1234", "FF", "FF", "FF", "FF", "3FE4h", "1FFFh", "01020304"}, Shown())
+                Assert.Equal({"3001", "0086", "2802", "1234", "11", "22", "33", "FF", "3FE4h", "1FFFh", "01020304"}, Shown())
             End Sub)
     End Sub
 
