@@ -2383,7 +2383,20 @@ Public Class Main
 
         End If
 
+        ' The read in VerifyFlashMemory14 overwrites UserID1 to UserID4, so the buffer's words are
+        ' kept and restored for VerifyUserID14.
+        Dim bufUserID1, bufUserID2, bufUserID3, bufUserID4 As Integer
+        bufUserID1 = UserID1
+        bufUserID2 = UserID2
+        bufUserID3 = UserID3
+        bufUserID4 = UserID4
+
         If Not VerifyFlashMemory14() Then ErrorFlag = ErrorFlag + 1     ' Flash memory verification
+
+        UserID1 = bufUserID1
+        UserID2 = bufUserID2
+        UserID3 = bufUserID3
+        UserID4 = bufUserID4
 
         If Not VerifyUserID14() Then ErrorFlag = ErrorFlag + 1          ' User ID verification
 

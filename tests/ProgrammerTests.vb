@@ -62,6 +62,10 @@ Public Class ProgrammerTests
                 Window.ButtonVerify.PerformClick()
                 Assert.Equal("PIC16F1827 の照合を完了しました。メモリの内容が一致しました。", Window.Info.Text)
 
+                Open(HexFile({&H3001, &H86, &H2802, &H1234}, {1, 2, 3, 5}, &H3FE4, &H1FFF, {&H11, &H22, &H33}))
+                Window.ButtonVerify.PerformClick()
+                Assert.StartsWith("PIC16F1827 の照合エラー！", Window.Info.Text)
+
                 Open(Other)
                 Window.ButtonVerify.PerformClick()
                 Assert.StartsWith("PIC16F1827 の照合エラー！", Window.Info.Text)
