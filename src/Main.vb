@@ -1767,6 +1767,11 @@ Public Class Main
         ' Each config word is rebuilt from its two bytes: CfgH &H3F and CfgL &HE4 give &H3FE4.
         Config1 = CfgH(0) * &H100 + CfgL(0)
         Config2 = CfgH(1) * &H100 + CfgL(1)
+        ' Combine Bytes
+        UserID1 = UserID(1) * 256 + UserID(0)
+        UserID2 = UserID(3) * 256 + UserID(2)
+        UserID3 = UserID(5) * 256 + UserID(4)
+        UserID4 = UserID(7) * 256 + UserID(6)
 
         Call RelocateConfig()
 
@@ -2164,6 +2169,11 @@ Public Class Main
 
         Config1 = CfgH(0) * &H100 + CfgL(0)
         Config2 = CfgH(1) * &H100 + CfgL(1)
+        ' Combine Bytes
+        UserID1 = UserID(1) * 256 + UserID(0)
+        UserID2 = UserID(3) * 256 + UserID(2)
+        UserID3 = UserID(5) * 256 + UserID(4)
+        UserID4 = UserID(7) * 256 + UserID(6)
 
         Call RelocateConfig()
         ' コードのエリアを更新
@@ -2383,20 +2393,7 @@ Public Class Main
 
         End If
 
-        ' The read in VerifyFlashMemory14 overwrites UserID1 to UserID4, so the buffer's words are
-        ' kept and restored for VerifyUserID14.
-        Dim bufUserID1, bufUserID2, bufUserID3, bufUserID4 As Integer
-        bufUserID1 = UserID1
-        bufUserID2 = UserID2
-        bufUserID3 = UserID3
-        bufUserID4 = UserID4
-
         If Not VerifyFlashMemory14() Then ErrorFlag = ErrorFlag + 1     ' Flash memory verification
-
-        UserID1 = bufUserID1
-        UserID2 = bufUserID2
-        UserID3 = bufUserID3
-        UserID4 = bufUserID4
 
         If Not VerifyUserID14() Then ErrorFlag = ErrorFlag + 1          ' User ID verification
 

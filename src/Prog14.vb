@@ -528,12 +528,6 @@ EndReadProgram:
         '******  Ending program Mode  ******
         エンド()
 
-        ' Combine Bytes
-        UserID1 = UserID(1) * 256 + UserID(0)
-        UserID2 = UserID(3) * 256 + UserID(2)
-        UserID3 = UserID(5) * 256 + UserID(4)
-        UserID4 = UserID(7) * 256 + UserID(6)
-
         txt = "コンフィギュレーション メモリを読み取りました。" : UpdateInfo(0)
         Return True
     End Function
@@ -2112,20 +2106,9 @@ EndReadProgram:
     Function VerifyUserID14() As Boolean
         Dim fault As Integer
         Dim m As Integer
-        Dim bufUserID1, bufUserID2, bufUserID3, bufUserID4 As Integer
         fault = 0
         txt = "ユーザーIDロケーションの照合中……" : UpdateInfo(0)
-        ' The read overwrites UserID1 to UserID4, so the buffer's words are kept and restored:
-        ' UserID1 to UserID4 then hold the buffer's words and UserID(0) to UserID(7) the chip's.
-        bufUserID1 = UserID1
-        bufUserID2 = UserID2
-        bufUserID3 = UserID3
-        bufUserID4 = UserID4
-        ReadConfigurationMemory14(False)
-        UserID1 = bufUserID1
-        UserID2 = bufUserID2
-        UserID3 = bufUserID3
-        UserID4 = bufUserID4
+        ReadConfigurationMemory14(False) ' ここでのValueは読み取った値ではなく.hexファイルの値
 
         ' PIC16F87x系は14ビットである
         If UserIDmask = &HFS Then m = 1 Else m = 2

@@ -5,7 +5,7 @@ Imports WindowsApplication
 ''' </summary>
 Public Class ProgrammerTests
 
-    Private Shared ReadOnly Other As String = HexFile({&H3002, &H86, &H2802, &H1234}, {1, 2, 3, 4}, &H3FE4, &H1FFF, {&H11, &H22, &H33})
+    Private Shared ReadOnly Other As String = HexFile({&H3002, &H86, &H2802, &H1234}, {4, 3, 2, 1}, &H3FE4, &H1FFF, {&H11, &H22, &H33})
 
     Private Shared Sub WriteSample()
         Ready()
