@@ -843,14 +843,14 @@ EndReadProgram:
 
                 If buf <> "FF3F" Then HighWordLimit = i / 2 : Exit For
 
-                ' 0 doubles as the empty-buffer marker tested right after the scan.
-                If i <= 1 Then HighWordLimit = 0
+                ' -1 is the empty-buffer marker tested right after the scan; 0 means only word 0.
+                If i <= 1 Then HighWordLimit = -1
             Next
         Catch ex As Exception
             MsgBox("エラー：WriteFlashMemory_1() " & Dec2Hex(HighWordLimit, 4))
         End Try
 
-        If HighWordLimit = 0 Then                          ' Code buffer is empty ?
+        If HighWordLimit = -1 Then                         ' Code buffer is empty ?
             txt = "Buffer is filled with FFh. Nothing was done to program memory." : UpdateInfo(2)
             Exit Sub
         End If
@@ -909,7 +909,7 @@ EndReadProgram:
                         Exit Sub
                     End If
                 End If
-                If i <= HighWordLimit Then                    ' 100408
+                If i < HighWordLimit Then                     ' 100408
                     If CommandIncrement() = False Then                 ' increment PC
                         txt = "Incrementing PC error." : UpdateInfo(2)
                         ProgBarStop()
@@ -997,9 +997,9 @@ EndReadProgram:
                 HexRead = CShort(FullHexData)
 
                 ' This path sends 3FFFh words as well; the blank skip exists only in the ICSPDAT
-                ' path. Every word in the loop passes 1 as the last argument, and only the OSCCAL
-                ' writes below pass 0.
-                If i <= HighWordLimit Then
+                ' path. Every word but the last passes 1 as the last argument (increment the PC),
+                ' so the PC stays on HighWordLimit; the last word and the OSCCAL writes pass 0.
+                If i < HighWordLimit Then
                     ProgCycleBB_1(HexRead, "P", 1, 1)         ' Write code memory
                 Else
                     ProgCycleBB_1(HexRead, "P", 1, 0)         ' Write code memory
