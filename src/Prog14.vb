@@ -1273,7 +1273,7 @@ EndReadProgram:
         Dim HexRead As Short
 
         HighWordLimit = CodeSize            ' Highest address of 4-word boundary
-        k = CodeSize
+        k = CodeSize + 1
         If Cal1Addr = CodeSize Then
             Code((2 * k) - 1) = &H3FS
             Code((2 * k) - 2) = &HFFS
