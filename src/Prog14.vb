@@ -2223,7 +2223,7 @@ EndReadProgram:
         ' this point has to add the 1 back; the mismatch exit and the normal path both do.
         j = 0
         ProgBarSet(0, CodeSize, 0, 6)
-        For i = 0 To CodeSize - 1
+        For i = 0 To CodeSize
             ProgBarStart(i)
             Temp = CodeInDev(2 * i + 1) * 256 + CodeInDev(2 * i)
             If Temp <> &H3FFFS Then
