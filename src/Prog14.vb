@@ -2068,7 +2068,7 @@ EndReadProgram:
         fault = 0
         txt = "データEEPROMの照合中……"
         UpdateInfo(0)
-        ReadEeprom14()
+        If ReadEeprom14() = False Then Exit Function
 
         ProgBarSet(0, DataSize, 0, 5)
         For n = 0 To DataSize
@@ -2108,7 +2108,7 @@ EndReadProgram:
         Dim m As Integer
         fault = 0
         txt = "ユーザーIDロケーションの照合中……" : UpdateInfo(0)
-        ReadConfigurationMemory14(False) ' ここでのValueは読み取った値ではなく.hexファイルの値
+        If ReadConfigurationMemory14(False) = False Then Exit Function ' ここでのValueは読み取った値ではなく.hexファイルの値
 
         ' PIC16F87x系は14ビットである
         If UserIDmask = &HFS Then m = 1 Else m = 2
@@ -2146,7 +2146,7 @@ EndReadProgram:
     '------------------------------------------------------------
     Function VerifyConfigurationMemory14() As Boolean
         txt = "コンフィグワードの照合中……" : UpdateInfo(0)
-        ReadConfigurationMemory14(False) ' ここでのValueは読み取った値ではなく.hexファイルの値
+        If ReadConfigurationMemory14(False) = False Then Exit Function ' ここでのValueは読み取った値ではなく.hexファイルの値
 
         ' Only bits set in CFG1 are compared on both sides, so other bits may differ; the message
         ' still prints the full words.
@@ -2247,7 +2247,7 @@ EndReadProgram:
 
         ' Devices with DataSize 0 skip the EEPROM check.
         If DataSize > 0 Then
-            ReadEeprom14()
+            If ReadEeprom14() = False Then Exit Function
             ProgBarSet(0, DataSize, 0, 6)
             For i = 0 To DataSize
                 ProgBarStart(i)
