@@ -159,7 +159,7 @@ Module Device
                 DataSize = &HFF
                 TestSize = &H1FF
                 DeviceID = &H27A0
-                Latch = &H1
+                Latch = &H8
                 CFG2 = &H3713
                 CfgStr = My.Resources.PIC16F1827
 
@@ -263,8 +263,6 @@ Module Device
                 CFG2 = &H3713
                 CfgStr = My.Resources.PIC16F1947
 
-            ' PIC16LF1823, PIC16LF1824 and PIC16LF1825 do not assign CFG2, so it keeps whatever
-            ' value it held before this call.
             Case "PIC16LF1823"
 
                 CodeSize = &H7FF
@@ -272,6 +270,7 @@ Module Device
                 TestSize = &HFF
                 DeviceID = &H2820
                 Latch = &H10
+                CFG2 = &H3713
 
                 CfgStr = My.Resources.PIC16F1826
 
@@ -282,6 +281,7 @@ Module Device
                 TestSize = &HFF
                 DeviceID = &H2840
                 Latch = &H20
+                CFG2 = &H3713
 
                 CfgStr = My.Resources.PIC16F1827
 
@@ -292,6 +292,7 @@ Module Device
                 TestSize = &HFF
                 DeviceID = &H2860
                 Latch = &H20
+                CFG2 = &H3713
 
                 CfgStr = My.Resources.PIC16F1825
 
