@@ -3,6 +3,7 @@ Module FileIO
     Public Function ImportHexFile(ByVal sFilename As String) As Boolean
         Dim dAddress As Long
         Dim bConfigExist As Boolean
+        Dim bConfig2Exist As Boolean
         Dim bBuffer As Byte
         Dim i As Integer
         Dim LineCount As Integer = 0
@@ -61,9 +62,9 @@ Module FileIO
                                         ' low byte and UserID(2k+1) the high byte of ID word k.
                                         MainH.UserID(dAddress - MainH.UserIDadr * 2) = bBuffer
                                     End If
-                                    ' Only the low byte of Config1 marks the config as present.
-                                    ' This lets a Config1 of zero be told apart from one missing
-                                    ' in the file.
+                                    ' Only the low byte of Config1 marks the config as present,
+                                    ' and likewise for Config2. This lets a word of zero be told
+                                    ' apart from one missing in the file.
                                     If dAddress = 2 * MainH.Cfg1Addr Then
                                         'Config1（Low）
                                         MainH.CfgL(0) = bBuffer
@@ -76,6 +77,7 @@ Module FileIO
                                     If dAddress = 2 * MainH.Cfg2Addr Then
                                         'Config2（Low）
                                         MainH.CfgL(1) = bBuffer
+                                        bConfig2Exist = True
                                     End If
                                     If dAddress = 2 * MainH.Cfg2Addr + 1 Then
                                         'Config2（High）
@@ -145,7 +147,7 @@ Module FileIO
             If (CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) <> 0 Then
                 HexConfig2 = CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))
                 MainH.Config2 = HexConfig2
-            ElseIf ((CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) = 0 And MainH.Cfg2Addr <> 0) Then
+            ElseIf ((CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) = 0 And MainH.Cfg2Addr <> 0 And bConfig2Exist = False) Then
                 HexConfig2 = &H3FFF
                 txt = "Hexファイル中にコンフィグワード２がふくまれていません。"
                 UpdateInfo(2)
