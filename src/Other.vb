@@ -156,8 +156,8 @@ Module Other
             ' スタート時の現在時間を Ticks の単位で求める
             StartTime = CDbl(DateTime.Now.Ticks)
 
-            ' 指定されたマイクロ秒数に 100 を掛けて Ticks 数とする
-            TimeDiff = delay * CLng(100)
+            ' 指定されたマイクロ秒数に 10 を掛けて Ticks 数とする（1 Tick = 100ns）
+            TimeDiff = delay * CLng(10)
 
             ' ストップする時間を求める
             StartTime += TimeDiff
