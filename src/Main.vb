@@ -560,6 +560,13 @@ Public Class Main
     '=====================================================================
     Sub SetupConfigCB()
 
+        ' The controls of the last setup are disposed with their fonts, which frees their window
+        ' handles; Clear alone would only remove them.
+        For Each c As Control In PanelAD.Controls.Cast(Of Control).Concat(PanelBN.Controls.Cast(Of Control)).Concat(PanelCB.Controls.Cast(Of Control)).ToArray()
+            Dim f As Font = c.Font
+            c.Dispose()
+            f.Dispose()
+        Next
         PanelAD.Controls.Clear()                     ' コントロールをいったんクリアする
         PanelBN.Controls.Clear()
         PanelCB.Controls.Clear()
