@@ -110,7 +110,7 @@ Module FileIO
                         'バイト数エラー
                         FileClose(1)
                         txt = LineCount + 1 & "行目のバイト数が一致しません！"
-                        UpdateInfo(3)
+                        UpdateInfo(_OrangeRed)
                         MsgBox(txt, vbExclamation)
                         Return False
                     End If
@@ -135,10 +135,10 @@ Module FileIO
                 MainH.Config1 = HexConfig1
             ElseIf (CInt(MainH.CfgH(0)) * 256 + CInt(MainH.CfgL(0))) = 0 And bConfigExist = False Then
                 txt = "Hexファイル中にコンフィグワードがふくまれていません。"
-                UpdateInfo(2)
+                UpdateInfo(_Yellow)
                 MsgBox(txt, vbExclamation)
                 txt = "コンフィグワードを3FFFhに設定しました。"
-                UpdateInfo(2)
+                UpdateInfo(_Yellow)
                 HexConfig1 = &H3FFF
                 MainH.Config1 = HexConfig1
             End If
@@ -150,10 +150,10 @@ Module FileIO
             ElseIf ((CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) = 0 And MainH.Cfg2Addr <> 0 And bConfig2Exist = False) Then
                 HexConfig2 = &H3FFF
                 txt = "Hexファイル中にコンフィグワード２がふくまれていません。"
-                UpdateInfo(2)
+                UpdateInfo(_Yellow)
                 MsgBox(txt, vbExclamation)
                 txt = "コンフィグワード２を3FFFhに設定しました。"
-                UpdateInfo(2)
+                UpdateInfo(_Yellow)
                 MainH.Config2 = HexConfig2
             End If
         Catch ex As Exception
@@ -161,7 +161,7 @@ Module FileIO
             ' ...) would fail.
             FileClose(1)
             txt = HexFileName & " の読み込みエラーです！"
-            UpdateInfo(3)
+            UpdateInfo(_OrangeRed)
             MsgBox(ex.ToString, vbCritical)
             Return False
         End Try
@@ -179,7 +179,7 @@ Module FileIO
         SaveHexFile = False
         If DevName = "" Then
             txt = "マイコンが指定されていません。"
-            UpdateInfo(2)
+            UpdateInfo(_Yellow)
             Exit Function
         End If
         Dim csaddress, cs As String
@@ -334,7 +334,7 @@ Module FileIO
         Catch ex As Exception
             FileClose(1)
             txt = SaveFileName & " への書き込みエラーです。"
-            UpdateInfo(3)
+            UpdateInfo(_OrangeRed)
             MsgBox(ex.ToString, vbExclamation)
 
             ResultW = False

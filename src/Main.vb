@@ -1734,7 +1734,7 @@ Public Class Main
         ElseIf result = 3 Then
 
             MainH.txt = MainH.txt & vbCrLf & "プログラム書き込みに失敗しました！"
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
             Exit Sub
 
         End If
@@ -1860,7 +1860,7 @@ Public Class Main
 
         MainH.txt = "プログラムメモリ をコードプロテクトしました。"
 
-        Call UpdateInfo(1)
+        Call UpdateInfo(_LimeGreen)
 
     End Sub
 
@@ -1879,7 +1879,7 @@ Public Class Main
 
             MainH.txt = "データEEPROM をコードプロテクトしました。"
 
-            Call UpdateInfo(1)
+            Call UpdateInfo(_LimeGreen)
 
         End If
 
@@ -2209,7 +2209,7 @@ Public Class Main
         If Not ReadDeviceID14() Then              ' デバイス ID の読み込み
 
             MainH.txt = MainH.txt & vbCrLf & "プログラム書き込みを中止しました。"
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
 
             Exit Sub
 
@@ -2219,14 +2219,14 @@ Public Class Main
         '-----------------------
         MainH.txt = MainH.DevName & " にプログラムを書き込みます。"
 
-        Call UpdateInfo(0)
+        Call UpdateInfo(_Azure)
 
         ' Erase always comes before the write. A device whose EraseAlgo has no erase sequence
         ' aborts here with nothing written.
         If Not EraseDevice() Then
 
             MainH.txt = MainH.txt & vbCrLf & "プログラム書き込みを中止しました。"
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
 
             Exit Sub
 
@@ -2237,7 +2237,7 @@ Public Class Main
         If Not WriteDevice() Then
 
             MainH.txt = MainH.txt & vbCrLf & "プログラム書き込みに失敗しました！"
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
 
             Exit Sub
 
@@ -2247,7 +2247,7 @@ Public Class Main
         '-----------------------
         MainH.txt = MainH.DevName & " を照合しています。"
 
-        Call UpdateInfo(0)
+        Call UpdateInfo(_Azure)
 
         Dim result As Integer
 
@@ -2261,7 +2261,7 @@ Public Class Main
         ElseIf result = 3 Then
 
             MainH.txt = MainH.txt & vbCrLf & "プログラム書き込みに失敗しました！"
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
             Exit Sub
 
         End If
@@ -2274,7 +2274,7 @@ Public Class Main
 
         MainH.txt = "プログラム書き込みは完了しました。"
 
-        Call UpdateInfo(1)
+        Call UpdateInfo(_LimeGreen)
 
     End Sub
 
@@ -2294,7 +2294,7 @@ Public Class Main
 
         MainH.txt = "書き込み中……"
 
-        Call UpdateInfo(0)
+        Call UpdateInfo(_Azure)
         '''''''''''''''''''''''''''''
         If (Cal1Addr = CodeSize) Then                                   ' 12F675KAM boot loader 対応
 
@@ -2354,7 +2354,7 @@ Public Class Main
 
             Case Else
                 MainH.txt = MainH.DevName & " は消去の手順が定義されていません。"
-                Call UpdateInfo(2)
+                Call UpdateInfo(_Yellow)
                 MsgBox(MainH.txt)
 
                 Return False
@@ -2392,7 +2392,7 @@ Public Class Main
 
             MainH.txt = "プログラムメモリは保護(コードプロテクト)されているので照合できません。"
 
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
 
             MsgBox(MainH.txt, MsgBoxStyle.Exclamation)
 
@@ -2413,7 +2413,7 @@ Public Class Main
 
                 MainH.txt = "データEEPROMは保護(コードプロテクト)されていますので照合できません。"
 
-                Call UpdateInfo(2)
+                Call UpdateInfo(_Yellow)
 
                 MsgBox(MainH.txt, MsgBoxStyle.Exclamation)
 
@@ -2435,7 +2435,7 @@ Public Class Main
 
                 MainH.txt = MainH.DevName & " の照合を完了しました。メモリの内容が一致しました。"
 
-                Call UpdateInfo(1)
+                Call UpdateInfo(_LimeGreen)
                 Return 1
             Else
 
@@ -2446,7 +2446,7 @@ Public Class Main
         Else
             MainH.txt = MainH.DevName & " の照合エラー！　メモリの内容が一致しません。"
 
-            Call UpdateInfo(2)
+            Call UpdateInfo(_Yellow)
 
             Return 3
 

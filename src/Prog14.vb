@@ -13,7 +13,7 @@ Module Prog14
         CPCheck = False
         DCheck = False
 
-        txt = DevName & " を消去しています。" : UpdateInfo(1)
+        txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
         If CP_CPD_Check(&H1S) = True Then
@@ -25,7 +25,7 @@ Module Prog14
                        & "その結果、プログラムメモリ内の全データは消去されます。" & vbCrLf _
                        & "続行しますか？", vbOKCancel, "消去の確認")
             If ans = vbCancel Then
-                txt = DevName & " の消去を中止しました。" : UpdateInfo(2)
+                txt = DevName & " の消去を中止しました。" : UpdateInfo(_Yellow)
                 Main.Enabled = True
                 Exit Function
             End If
@@ -40,7 +40,7 @@ Module Prog14
                        & "その結果、データEEPROM内の全データは消去されます。" & vbCrLf _
                        & "続行しますか？", vbOKCancel, "消去の確認")
             If ans = vbCancel Then
-                txt = DevName & " の消去を中止しました。" : UpdateInfo(2)
+                txt = DevName & " の消去を中止しました。" : UpdateInfo(_Yellow)
                 Main.Enabled = True
                 Exit Function
             End If
@@ -59,7 +59,7 @@ Module Prog14
         If スタート() = False Then Exit Function
         '***** Executing Bulk Erase procedure *****
         If CommandLoadConfig(-1) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
         Send_ICSP_Command(9)      ' 09hコマンドを送って消去モードへ
@@ -73,7 +73,7 @@ Module Prog14
         '***** End Programming *****
         エンド()
 
-        txt = DevName & " を消去しました。" : UpdateInfo(1)
+        txt = DevName & " を消去しました。" : UpdateInfo(_LimeGreen)
 
         '******** ProgramMode(スタートへ) will be excuted by the calling function ************
         Return (True)
@@ -91,7 +91,7 @@ Module Prog14
         CPCheck = False
         DCheck = False
 
-        txt = DevName & " を消去しています。" : UpdateInfo(1)
+        txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
         If CP_CPD_Check(&H1S) = True Then
@@ -101,7 +101,7 @@ Module Prog14
                        & "その結果、プログラムメモリ内の全データは消去されます。" & vbCrLf _
                        & "続行しますか？", vbOKCancel, "消去の確認")
             If ans = vbCancel Then
-                txt = DevName & " の消去を中止しました。" : UpdateInfo(2)
+                txt = DevName & " の消去を中止しました。" : UpdateInfo(_Yellow)
                 Main.Enabled = True
                 Exit Function
             End If
@@ -120,7 +120,7 @@ Module Prog14
                            & "その結果、データEEPROM内の全データは消去されます。" & vbCrLf _
                            & "続行しますか？", vbOKCancel, "消去の確認")
                 If ans = vbCancel Then
-                    txt = DevName & " の消去を中止しました。" : UpdateInfo(2)
+                    txt = DevName & " の消去を中止しました。" : UpdateInfo(_Yellow)
                     Main.Enabled = True
                     Exit Function
                 End If
@@ -133,7 +133,7 @@ Module Prog14
         If スタート() = False Then Exit Function
         '****** Entering Program Mode *******
         If CommandLoadConfig(&H3FFFS) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
 
@@ -156,7 +156,7 @@ Module Prog14
         '***** End Programming *****
         エンド()
 
-        txt = DevName & " を消去しました。" : UpdateInfo(1)
+        txt = DevName & " を消去しました。" : UpdateInfo(_LimeGreen)
 
         '******** ProgramMode(スタートへ) will be excuted by the calling function ************
         Return (True)
@@ -178,7 +178,7 @@ Module Prog14
         If スタート() = False Then Exit Function
         '****** Read Configuration Memory and Device ID *******
         If CommandLoadConfig(-1) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Return True
         End If
         ' Reads eight words from the configuration start and keeps only the last one, at offset 7,
@@ -191,7 +191,7 @@ Module Prog14
                 CfgH(0) = Msb
             End If
             If CommandIncrement() = False Then
-                txt = "Incrementing PC error." : UpdateInfo(2)
+                txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                 Return True
             End If
         Next
@@ -206,21 +206,21 @@ Module Prog14
                 ' that bit.
                 If (CP > 0) And ((CfgH(0) * 256 + CfgL(0)) And CP) <> CP Then
                     txt = "プログラムメモリはコードプロテクトされています！"
-                    UpdateInfo(2) : Return True
+                    UpdateInfo(_Yellow) : Return True
                 End If
                 If (CPD > 0) And ((CfgH(0) * 256 + CfgL(0)) And CPD) <> CPD Then
                     txt = "データEEPROMはコードプロテクトされています！"
-                    UpdateInfo(2) : Return True
+                    UpdateInfo(_Yellow) : Return True
                 End If
             Case &H1S                         ' CP only (e.g, PIC16F63 Flash)
                 If (CP > 0) And ((CfgH(0) * 256 + CfgL(0)) And CP) <> CP Then
                     txt = "プログラムメモリはコードプロテクトされています！"
-                    UpdateInfo(2) : Return True
+                    UpdateInfo(_Yellow) : Return True
                 End If
             Case &H40S                        ' CPD only (e.g, PIC16F62 EEPROM
                 If (CPD > 0) And ((CfgH(0) * 256 + CfgL(0)) And CPD) <> CPD Then
                     txt = "データEEPROMはコードプロテクトされています！"
-                    UpdateInfo(2) : Return True
+                    UpdateInfo(_Yellow) : Return True
                 End If
         End Select
 
@@ -235,7 +235,7 @@ Module Prog14
         ' PIC16F83 and PIC16F84 have no device ID, so True is returned without entering
         ' programming mode.
         If DevName = "PIC16F83" Or DevName = "PIC16F84" Then
-            txt = DevName & " は古い機種なので、デバイスIDはもともとありません。" : UpdateInfo(2)
+            txt = DevName & " は古い機種なので、デバイスIDはもともとありません。" : UpdateInfo(_Yellow)
             Return True
         End If
 
@@ -243,7 +243,7 @@ Module Prog14
         If スタート() = False Then Exit Function
         '****** Read Configuration Memory *******
         If CommandLoadConfig(-1) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
         ' The device ID is the word at configuration offset 6, the same index
@@ -256,7 +256,7 @@ Module Prog14
         ' that still matches.
         DeviceIDTemp = (((Msb * 256) + Lsb) And DeviceIDmask)
         If DeviceIDTemp <> DeviceID Then
-            txt = "マイコンが識別できません(デバイスIDが一致しません)。" : UpdateInfo(2)
+            txt = "マイコンが識別できません(デバイスIDが一致しません)。" : UpdateInfo(_Yellow)
             MsgBox(txt)
             エンド()
             Exit Function
@@ -312,7 +312,7 @@ Module Prog14
                         If (j + 1) Mod 64 = 0 Then
                             txt = "プログラムメモリを読み取り中…… " & vbCrLf _
                             & (m * 1024) + j + 1 & " / " & CodeSize + 1 & " ワード"
-                            UpdateInfo(0)
+                            UpdateInfo(_Azure)
                         End If
                         ProgBarStart(m * 1024 + j)
                         データビット = ""
@@ -347,7 +347,7 @@ Module Prog14
                     ' past it.
                     If Counter >= CodeSize Then GoTo EndReadProgram
                     If CommandIncrement() = False Then
-                        txt = "Incrementing PC error." : UpdateInfo(2)
+                        txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                         Exit Function
                     End If
 EndReadProgram:
@@ -356,7 +356,7 @@ EndReadProgram:
                     If (Counter + 1) Mod 64 = 0 Then
                         txt = "プログラムメモリを読み取り中…… " & vbCrLf _
                             & Counter + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(Counter)
                 Next
@@ -379,7 +379,7 @@ EndReadProgram:
 
         ' Programming mode is closed before the configuration read, which opens its own session.
         ' That read runs with CheckID False (0), so no device ID mismatch is reported from here.
-        txt = "プログラムメモリを読み取りました。" : UpdateInfo(0)
+        txt = "プログラムメモリを読み取りました。" : UpdateInfo(_Azure)
 
         '-----------------------------------------------------------
         ' 2. Read configuration memory
@@ -414,7 +414,7 @@ EndReadProgram:
         If スタート() = False Then Exit Function
         '****** Read Configuration Memory and Device ID *******
         If CommandLoadConfig(-1) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
 
@@ -455,7 +455,7 @@ EndReadProgram:
                     ' No increment follows the last word, so the PC ends on offset NumWords.
                     If m < NumWords Then
                         If CommandIncrement() = False Then
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             Exit Function
                         End If
                     End If
@@ -478,7 +478,7 @@ EndReadProgram:
                         DeviceIDTemp = TestMemData((2 * k) + 1) * 256 + TestMemData((2 * k) + 0) _
                             And DeviceIDmask
                         If DeviceIDTemp <> DeviceID Then
-                            txt = "マイコンが識別できません(デバイスIDが一致しません)。" : UpdateInfo(2)
+                            txt = "マイコンが識別できません(デバイスIDが一致しません)。" : UpdateInfo(_Yellow)
                             MsgBox(txt)
                             エンド()
                             ReadConfigurationMemory14 = False
@@ -528,7 +528,7 @@ EndReadProgram:
         '******  Ending program Mode  ******
         エンド()
 
-        txt = "コンフィギュレーション メモリを読み取りました。" : UpdateInfo(0)
+        txt = "コンフィギュレーション メモリを読み取りました。" : UpdateInfo(_Azure)
         Return True
     End Function
 
@@ -544,7 +544,7 @@ EndReadProgram:
         ' from 0 in program memory.
         If Cal1Addr > 8192 Then
             If CommandLoadConfig(-1) = False Then
-                txt = "Load Configuration error." : UpdateInfo(2)
+                txt = "Load Configuration error." : UpdateInfo(_Yellow)
                 Exit Function
             End If
 
@@ -568,13 +568,13 @@ EndReadProgram:
             ' example 3480h passes, while an erased 3FFFh returns False and leaves Osccal1
             ' unchanged.
             If Mid(Dec2Hex(bufOsccal1, 4), 1, 2) <> "34" Then
-                txt = "Reading OSCCAL error(missing instruction '34h'.)" : UpdateInfo(2)
+                txt = "Reading OSCCAL error(missing instruction '34h'.)" : UpdateInfo(_Yellow)
                 Exit Function
             End If
         End If
         Osccal1 = bufOsccal1
 
-        txt = "OSCCAL Value = " & Dec2Hex(bufOsccal1, 4) & "h." : UpdateInfo(0)
+        txt = "OSCCAL Value = " & Dec2Hex(bufOsccal1, 4) & "h." : UpdateInfo(_Azure)
         Return True
 
     End Function
@@ -594,7 +594,7 @@ EndReadProgram:
 
         '****** Entering Program Mode *******
         If スタート() = False Then Exit Function
-        txt = "データEEPROMを読み取り中……" : UpdateInfo(0)
+        txt = "データEEPROMを読み取り中……" : UpdateInfo(_Azure)
 
         ' ProgType values other than &H4 and &H10 read nothing and leave EEDataInDev as it was,
         ' yet the function still returns True.
@@ -642,7 +642,7 @@ EndReadProgram:
         '******* Ending Programming 処理の末期に行う *******
         エンド()
 
-        txt = "データEEPROMを読み取りました。" : UpdateInfo(0)
+        txt = "データEEPROMを読み取りました。" : UpdateInfo(_Azure)
 
         Return True
 
@@ -666,22 +666,22 @@ EndReadProgram:
                 ' The value passes through four-digit hex text to become the Short that
                 ' ProgCycle14 takes, e.g. 3480 becomes &H3480.
                 If ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True) <> True Then
-                    txt = "周波数校正値の復元に失敗しました！" : UpdateInfo(3)
+                    txt = "周波数校正値の復元に失敗しました！" : UpdateInfo(_OrangeRed)
                     エンド()
                     ChangeCalValue = False
                     Exit Function
                 End If
-                txt = "消去前の周波数校正値を復元しました。" : UpdateInfo(0)
+                txt = "消去前の周波数校正値を復元しました。" : UpdateInfo(_Azure)
             ElseIf ChangeCalValue = True Then
                 ' Only 0 counts as unset here and is replaced by 3480h. WriteFlashMemory_1, by
                 ' contrast, replaces any value whose high byte isn't 34h.
                 If tempOsccal1 = 0 Then
-                    txt = "校正値が指定されていませんでしたので、3480h（中間値）に設定しました。" : UpdateInfo(2)
+                    txt = "校正値が指定されていませんでしたので、3480h（中間値）に設定しました。" : UpdateInfo(_Yellow)
                     tempOsccal1 = &H3480S
                 End If
                 bufOsccal1 = tempOsccal1
                 If ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True) <> True Then
-                    txt = "周波数校正値の復元に失敗しました！" : UpdateInfo(3)
+                    txt = "周波数校正値の復元に失敗しました！" : UpdateInfo(_OrangeRed)
                     MsgBox(txt, vbExclamation)
                     エンド()
                     ChangeCalValue = False
@@ -697,7 +697,7 @@ EndReadProgram:
             If スタート() = False Then Exit Function
             '****** Read Configuration Memory and Device ID *******
             If CommandLoadConfig(-1) = False Then
-                txt = "Load Configuration error." : UpdateInfo(2)
+                txt = "Load Configuration error." : UpdateInfo(_Yellow)
                 Exit Function
             End If
             ' Load Configuration puts the PC at 8192, so 8 increments reach 8200 (2008h).
@@ -706,7 +706,7 @@ EndReadProgram:
                 bufOsccal1 = tempOsccal1
                 If ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "C", True) <> True Then
                     エンド()
-                    txt = "2008h番地の校正値の書き込みに失敗しました！" : UpdateInfo(3)
+                    txt = "2008h番地の校正値の書き込みに失敗しました！" : UpdateInfo(_OrangeRed)
                     MsgBox(txt, vbExclamation)
                     ChangeCalValue = False
                     Exit Function
@@ -714,7 +714,7 @@ EndReadProgram:
             End If
             エンド()
             ChangeCalValue = False
-            txt = "2008h番地に校正値を書き込みました。" : UpdateInfo(0)
+            txt = "2008h番地に校正値を書き込みました。" : UpdateInfo(_Azure)
             Return True
         End If                                           ' 100408
 
@@ -722,7 +722,7 @@ EndReadProgram:
             If スタート() = False Then Exit Function
             '****** Read Configuration Memory and Device ID *******
             If CommandLoadConfig(-1) = False Then
-                txt = "Load Configuration error." : UpdateInfo(2)
+                txt = "Load Configuration error." : UpdateInfo(_Yellow)
                 Exit Function
             End If
             ' Nine increments from 8192 reach 8201 (2009h).
@@ -731,7 +731,7 @@ EndReadProgram:
                 bufOsccal1 = tempOsccal1
                 If ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "C", True) <> True Then
                     エンド()
-                    txt = "2009h番地の校正値の書き込みに失敗しました！" : UpdateInfo(3)
+                    txt = "2009h番地の校正値の書き込みに失敗しました！" : UpdateInfo(_OrangeRed)
                     MsgBox(txt, vbExclamation)
                     ChangeCalValue = False
                     Exit Function
@@ -739,7 +739,7 @@ EndReadProgram:
             End If
             エンド()
             ChangeCalValue = False
-            txt = "2009h番地に校正値を書き込みました。" : UpdateInfo(0)
+            txt = "2009h番地に校正値を書き込みました。" : UpdateInfo(_Azure)
             Return True
         End If
         ' This case is keyed on Cal2Addr and writes tempOsccal2. It is reached only when Cal1Addr
@@ -748,7 +748,7 @@ EndReadProgram:
             If スタート() = False Then Exit Function
             '****** Read Configuration Memory and Device ID *******
             If CommandLoadConfig(-1) = False Then
-                txt = "Load Configuration error." : UpdateInfo(2)
+                txt = "Load Configuration error." : UpdateInfo(_Yellow)
                 Exit Function
             End If
             ' Ten increments from 8192 reach 8202 (200Ah).
@@ -758,7 +758,7 @@ EndReadProgram:
                 bufOsccal2 = tempOsccal2
                 If ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal2, 4)), "C", True) <> True Then
                     エンド()
-                    txt = "200Ah番地の校正値の書き込みに失敗しました！" : UpdateInfo(3)
+                    txt = "200Ah番地の校正値の書き込みに失敗しました！" : UpdateInfo(_OrangeRed)
                     MsgBox(txt, vbExclamation)
                     ChangeCalValue = False
                     Exit Function
@@ -766,7 +766,7 @@ EndReadProgram:
             End If
             エンド()
             ChangeCalValue = False
-            txt = "200Ah番地に校正値を書き込みました。" : UpdateInfo(0)
+            txt = "200Ah番地に校正値を書き込みました。" : UpdateInfo(_Azure)
             Return True
         End If
 
@@ -796,7 +796,7 @@ EndReadProgram:
             Case 1
                 WriteFlashMemory_1()
             Case Else
-                txt = "プログラム書き込みを中止しました（No Latch count）。" : UpdateInfo(3)
+                txt = "プログラム書き込みを中止しました（No Latch count）。" : UpdateInfo(_OrangeRed)
                 Return (False)
         End Select
 
@@ -816,7 +816,7 @@ EndReadProgram:
         ' OSCCAL word at CodeSize when Cal1Addr is in program memory. In the ICSPDAT path 3FFFh
         ' words aren't programmed, but the PC still steps past them so addresses stay aligned with
         ' the buffer.
-        txt = "プログラムメモリに書き込み中……" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込み中……" : UpdateInfo(_Azure)
 
         Dim i, ByteCounter As Integer
         Dim PCounter As Integer
@@ -851,7 +851,7 @@ EndReadProgram:
         End Try
 
         If HighWordLimit = -1 Then                         ' Code buffer is empty ?
-            txt = "Buffer is filled with FFh. Nothing was done to program memory." : UpdateInfo(2)
+            txt = "Buffer is filled with FFh. Nothing was done to program memory." : UpdateInfo(_Yellow)
             Exit Sub
         End If
 
@@ -869,7 +869,7 @@ EndReadProgram:
                 If i Mod 64 = 0 Then
                     txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                           & i + 1 & " / " & HighWordLimit + 1 & " ワード"
-                    UpdateInfo(0)
+                    UpdateInfo(_Azure)
                 End If
                 ProgBarStart(i)
 
@@ -898,7 +898,7 @@ EndReadProgram:
                     If ProgCycle14(HexRead, "P", True) <> True Then
 
                         エンド()
-                        txt = Dec2Hex(i, 4) & "h番地で書き込みエラーがありました。" : UpdateInfo(3)   ' Writing error
+                        txt = Dec2Hex(i, 4) & "h番地で書き込みエラーがありました。" : UpdateInfo(_OrangeRed)   ' Writing error
                         txt = "プログラム書き込みに失敗しました！"   ' Writing error
                         MsgBox(txt, vbExclamation)
 
@@ -911,7 +911,7 @@ EndReadProgram:
                 End If
                 If i < HighWordLimit Then                     ' 100408
                     If CommandIncrement() = False Then                 ' increment PC
-                        txt = "Incrementing PC error." : UpdateInfo(2)
+                        txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                         ProgBarStop()
                         Exit Sub
                     End If
@@ -933,24 +933,24 @@ EndReadProgram:
                     If CommandIncrementN(CodeSize - HighWordLimit) = False Then Exit Sub
                 End If
 
-                txt = "周波数校正値を処理しています。" : UpdateInfo(0)
+                txt = "周波数校正値を処理しています。" : UpdateInfo(_Azure)
                 ' 周波数校正値を復元するとき・消すとき
                 If ChangeCalValue = False Then
                     bufOsccal1 = Osccal1    ' ファイルの開始時に読み取りしたOSCCAL値を復元する
                     ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True)
-                    txt = "デフォルトの周波数校正値を復元しました。" : UpdateInfo(0)
+                    txt = "デフォルトの周波数校正値を復元しました。" : UpdateInfo(_Azure)
 
                     ' 周波数校正値を変更するとき
                 ElseIf ChangeCalValue = True Then
                     ' Any value whose high byte isn't 34h, including an unset 0, is replaced by
                     ' 3480h before it is written.
                     If Mid(Dec2Hex(tempOsccal1, 4), 1, 2) <> "34" Then
-                        txt = "校正値が指定されていませんでしたので、中間値（3480h）に設定しました。" : UpdateInfo(2)
+                        txt = "校正値が指定されていませんでしたので、中間値（3480h）に設定しました。" : UpdateInfo(_Yellow)
                         tempOsccal1 = &H3480S
                     End If
                     bufOsccal1 = tempOsccal1
                     ProgCycle14(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True)
-                    txt = "オプションの指定にしたがって周波数校正値を変更しました。" : UpdateInfo(0)
+                    txt = "オプションの指定にしたがって周波数校正値を変更しました。" : UpdateInfo(_Azure)
 
                 End If
             End If
@@ -975,7 +975,7 @@ EndReadProgram:
                 If i Mod 64 = 0 Then
                     txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                           & i + 1 & " / " & HighWordLimit + 1 & " ワード"
-                    UpdateInfo(0)
+                    UpdateInfo(_Azure)
                 End If
                 ProgBarStart(i)
 
@@ -1019,29 +1019,29 @@ EndReadProgram:
                     If CommandIncrementN(CodeSize - HighWordLimit) = False Then Exit Sub
                 End If
 
-                txt = "周波数校正値を処理しています。" : UpdateInfo(0)
+                txt = "周波数校正値を処理しています。" : UpdateInfo(_Azure)
                 ' 周波数校正値を復元するとき・消すとき
                 If ChangeCalValue = False Then
                     bufOsccal1 = Osccal1    ' ファイルの開始時に読み取りしたOSCCAL値を復元する
                     ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", 1, 0)
-                    txt = "デフォルトの周波数校正値を復元しました。" : UpdateInfo(0)
+                    txt = "デフォルトの周波数校正値を復元しました。" : UpdateInfo(_Azure)
 
                     ' 周波数校正値を変更するとき
                 ElseIf ChangeCalValue = True Then
                     If Mid(Dec2Hex(tempOsccal1, 4), 1, 2) <> "34" Then
-                        txt = "校正値が指定されていませんでしたので、中間値（3480h）に設定しました。" : UpdateInfo(2)
+                        txt = "校正値が指定されていませんでしたので、中間値（3480h）に設定しました。" : UpdateInfo(_Yellow)
                         tempOsccal1 = &H3480S
                     End If
                     bufOsccal1 = tempOsccal1
                     ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", 1, 0)
-                    txt = "オプションの指定にしたがって周波数校正値を変更しました。" : UpdateInfo(0)
+                    txt = "オプションの指定にしたがって周波数校正値を変更しました。" : UpdateInfo(_Azure)
 
                 End If
             End If
             エンド()
         End If
 
-        txt = "プログラムメモリに書き込みました。" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込みました。" : UpdateInfo(_Azure)
     End Sub
 
     '------------------------------------------------------------
@@ -1054,7 +1054,7 @@ EndReadProgram:
         ' Writes program memory two words per programming cycle. Code is read from byte 0 in step
         ' with the PC, and blank pairs are skipped with two increments. CodeSize is put back to
         ' its entry value on both the normal and the error exits.
-        txt = "プログラムメモリに書き込み中……" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込み中……" : UpdateInfo(_Azure)
 
         Dim PulseCount, i, j, CodeCounter As Integer
         Dim k, HighWordLimit As Integer
@@ -1086,7 +1086,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1114,7 +1114,7 @@ EndReadProgram:
                         CommandLoadProg(HexRead)         ' write data into write buffer
 
                         If CommandIncrement() = False Then                 ' increment PC
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             ProgBarStop()
                             Exit Sub
                         End If
@@ -1127,7 +1127,7 @@ EndReadProgram:
                         ProgCycle14(&H0S, "P", 0)         ' Write code memory
 
                         If CommandIncrement() = False Then
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             ProgBarStop()
                             Exit Sub
                         End If
@@ -1142,7 +1142,7 @@ EndReadProgram:
                 エンド()
                 ProgBarStop()
                 CodeSize = HighWordLimit                 ' Backup original code size
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
@@ -1168,7 +1168,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1231,14 +1231,14 @@ EndReadProgram:
                 エンド()
                 ProgBarStop()
                 CodeSize = HighWordLimit                 ' Backup original code size
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
         End If                                           ' ProgramType = &H10S Then Or ProgramType = &H20S
 
         ProgBarStop()
-        txt = "プログラムメモリに書き込みました。" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込みました。" : UpdateInfo(_Azure)
     End Sub
 
     '  00  << PIC16F8x          手順　by 4 instructions of Command, and program method >>
@@ -1265,7 +1265,7 @@ EndReadProgram:
     Sub WriteFlashMemory_4(ByVal Internal As Boolean)
         ' Same scheme as WriteFlashMemory_2, with four words per programming cycle; CodeSize is
         ' restored from HighWordLimit on both exits.
-        txt = "プログラムメモリに書き込み中……" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込み中……" : UpdateInfo(_Azure)
 
         Dim PulseCount, i, j, ByteCounter As Integer
         Dim k, HighWordLimit As Integer
@@ -1297,7 +1297,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1326,7 +1326,7 @@ EndReadProgram:
                         ' and the next increment moves to the following block.
                         For j = 0 To 2                           ' 3 increments
                             If CommandIncrement() = False Then
-                                txt = "Incrementing PC error." : UpdateInfo(2)
+                                txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                                 ProgBarStop()
                                 Exit Sub
                             End If
@@ -1337,7 +1337,7 @@ EndReadProgram:
                         ProgCycle14(&H0S, "P", 0)         ' Write code memory
 
                         If CommandIncrement() = False Then
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             ProgBarStop()
                             Exit Sub
                         End If
@@ -1352,7 +1352,7 @@ EndReadProgram:
                 エンド()
                 ProgBarStop()
                 CodeSize = HighWordLimit                 ' Backup original code size
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
@@ -1377,7 +1377,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1427,12 +1427,12 @@ EndReadProgram:
                 エンド()
                 ProgBarStop()
                 CodeSize = HighWordLimit                 ' Backup original code size
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
         End If
-        txt = "プログラムメモリに書き込みました。" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込みました。" : UpdateInfo(_Azure)
 
     End Sub
 
@@ -1445,7 +1445,7 @@ EndReadProgram:
     Sub WriteFlashMemory_8(ByVal Internal As Boolean)
         ' Eight words per programming cycle. Unlike the 2- and 4-word routines, this one neither
         ' saves nor restores CodeSize.
-        txt = "プログラムメモリに書き込み中……" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込み中……" : UpdateInfo(_Azure)
 
         Dim PulseCount, i, j, ByteCounter As Integer
         Dim DL As Integer
@@ -1467,7 +1467,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1495,7 +1495,7 @@ EndReadProgram:
                         ' eight-word latch, leaving the PC on the last word.
                         For j = 0 To 6                           ' 7 increments
                             If CommandIncrement() = False Then
-                                txt = "Incrementing PC error." : UpdateInfo(2)
+                                txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                                 ProgBarStop()
                                 Exit Sub
                             End If
@@ -1506,7 +1506,7 @@ EndReadProgram:
                         ProgCycle14(&H0S, "P", 0)         ' Write code memory
 
                         If CommandIncrement() = False Then
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             ProgBarStop()
                             Exit Sub
                         End If
@@ -1517,7 +1517,7 @@ EndReadProgram:
             Catch
                 エンド()
                 ProgBarStop()
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
@@ -1541,7 +1541,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1600,12 +1600,12 @@ EndReadProgram:
             Catch
                 エンド()
                 ProgBarStop()
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
         End If                                           ' ProgramType = &H10S 
-        txt = "プログラムメモリに書き込みました。" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込みました。" : UpdateInfo(_Azure)
 
     End Sub
 
@@ -1621,7 +1621,7 @@ EndReadProgram:
         ' General form for any Latch, writing Latch words per programming cycle. The loop steps by
         ' Latch words and the last block reads Latch words from i, so Code must hold 2 × Latch
         ' bytes from there even when CodeSize + 1 isn't a multiple of Latch.
-        txt = "プログラムメモリに書き込み中……" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込み中……" : UpdateInfo(_Azure)
 
         Dim PulseCount, i, j, ByteCounter As Integer
         Dim DL As Integer
@@ -1645,7 +1645,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1682,7 +1682,7 @@ EndReadProgram:
                             ' increment PC but don't send the last increment PC for writing loop
                             If j < (Latch - 1) Then
                                 If CommandIncrement() = False Then
-                                    txt = "Incrementing PC error." : UpdateInfo(2)
+                                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                                     ProgBarStop()
                                     Exit Sub
                                 End If
@@ -1696,7 +1696,7 @@ EndReadProgram:
                         ' This increment after programming moves the PC from the block's last word
                         ' to the first word of the next block.
                         If CommandIncrement() = False Then
-                            txt = "Incrementing PC error." : UpdateInfo(2)
+                            txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                             ProgBarStop()
                             Exit Sub
                         End If
@@ -1709,7 +1709,7 @@ EndReadProgram:
             Catch       ' 2010/7/7
                 エンド()
                 ProgBarStop()
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
@@ -1732,7 +1732,7 @@ EndReadProgram:
                     If i Mod 64 = 0 Then
                         txt = "プログラムメモリに書き込み中…… " & vbCrLf _
                               & i + 1 & " / " & CodeSize + 1 & " ワード"
-                        UpdateInfo(0)
+                        UpdateInfo(_Azure)
                     End If
                     ProgBarStart(i)
 
@@ -1787,12 +1787,12 @@ EndReadProgram:
             Catch
                 エンド()
                 ProgBarStop()
-                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(3)
+                txt = "プログラムメモリ書き込みでエラーがありました！" : UpdateInfo(_OrangeRed)
                 MsgBox(txt, vbCritical)
                 Exit Sub
             End Try
         End If                                           ' ProgramType = &H10S or &H20S Then
-        txt = "プログラムメモリに書き込みました。" : UpdateInfo(0)
+        txt = "プログラムメモリに書き込みました。" : UpdateInfo(_Azure)
     End Sub
 
     '------------------------------------------------------------
@@ -1801,7 +1801,7 @@ EndReadProgram:
     Function WriteEeprom14() As Boolean
         ' Writes DataSize + 1 bytes of EEData, skipping FFh. Only ProgType &H4 and &H10 write
         ' anything; other values still close programming mode and return True.
-        txt = "データEEPROMに書き込み中……" : UpdateInfo(0)
+        txt = "データEEPROMに書き込み中……" : UpdateInfo(_Azure)
 
         Dim n As Integer
         Dim EDL As Short
@@ -1817,7 +1817,7 @@ EndReadProgram:
                 For n = 0 To DataSize
                     txt = "データEEPROMに書き込み中…… " & vbCrLf _
                         & n + 1 & " / " & DataSize + 1 & " バイト"
-                    UpdateInfo(0)
+                    UpdateInfo(_Azure)
                     ProgBarStart(n)
 
                     ' Only the low byte of each EEData entry is used. FFh is the erased state and
@@ -1829,13 +1829,13 @@ EndReadProgram:
                         If ProgCycleData14(EDL, 1) = False Then
                             エンド()
                             ProgBarStop()
-                            txt = Dec2Hex(n, 3) & "h番地でデータEEPROMの書き込みに失敗しました！" : UpdateInfo(3)
+                            txt = Dec2Hex(n, 3) & "h番地でデータEEPROMの書き込みに失敗しました！" : UpdateInfo(_OrangeRed)
                             Exit Function
                         End If
                     End If
 
                     If CommandIncrement() = False Then
-                        txt = "Incrementing PC error." : UpdateInfo(2)
+                        txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                         ProgBarStop()
                         Exit Function
                     End If
@@ -1849,7 +1849,7 @@ EndReadProgram:
                 For n = 0 To DataSize
                     txt = "データEEPROMに書き込み中…… " & vbCrLf _
                         & n + 1 & " / " & DataSize + 1 & " バイト"
-                    UpdateInfo(0)
+                    UpdateInfo(_Azure)
                     ProgBarStart(n)
 
                     ' The FT245R is reset every 511 bytes, at 0, 511, 1022, and so on.
@@ -1872,7 +1872,7 @@ EndReadProgram:
         エンド()
 
         txt = "データEEPROMに書き込みました。"
-        UpdateInfo(0)
+        UpdateInfo(_Azure)
         Return True
     End Function
 
@@ -1882,7 +1882,7 @@ EndReadProgram:
     Function WriteUserID14() As Boolean
         ' Writes UserID1 to UserID4, each ORed with UserIDUpper, into the four words starting
         ' where Load Configuration puts the PC.
-        txt = "ユーザーIDロケーションに書き込み中……" : UpdateInfo(0)
+        txt = "ユーザーIDロケーションに書き込み中……" : UpdateInfo(_Azure)
 
         '****** Entering Programming Mode *******
         If スタート() = False Then Exit Function
@@ -1892,7 +1892,7 @@ EndReadProgram:
                 '****** PIC16F87 is a little strange Programing Type *******
                 ' Entering ConfigurationMemory mode
                 If CommandLoadConfig(-1) = False Then
-                    txt = "Load Configuration error." : UpdateInfo(2)
+                    txt = "Load Configuration error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
 
@@ -1904,7 +1904,7 @@ EndReadProgram:
             Case Else
                 '****** Read Configuration Memory and Device ID *******
                 If CommandLoadConfig(-1) = False Then
-                    txt = "Load Configuration error." : UpdateInfo(2)
+                    txt = "Load Configuration error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
         End Select
@@ -1927,17 +1927,17 @@ EndReadProgram:
 
                 CommandLoadProg(UserID1 Or UserIDUpper)
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 CommandLoadProg(UserID2 Or UserIDUpper)
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 CommandLoadProg(UserID3 Or UserIDUpper)
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 CommandLoadProg(UserID4 Or UserIDUpper)
@@ -1952,19 +1952,19 @@ EndReadProgram:
                 ' Other devices program each ID in its own cycle, with the PC stepped between
                 ' them.
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 ProgCycle14(UserID2 Or UserIDUpper, "U", True)
 
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 ProgCycle14(UserID3 Or UserIDUpper, "U", True)
 
                 If CommandIncrement() = False Then
-                    txt = "Incrementing PC error." : UpdateInfo(2)
+                    txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                     Exit Function
                 End If
                 ProgCycle14(UserID4 Or UserIDUpper, "U", True)
@@ -1972,7 +1972,7 @@ EndReadProgram:
 
         '****** Writing End *******
         エンド()
-        txt = "ユーザーIDを書き込みました。" : UpdateInfo(0)
+        txt = "ユーザーIDを書き込みました。" : UpdateInfo(_Azure)
         Return (True)
     End Function
 
@@ -1981,14 +1981,14 @@ EndReadProgram:
     '------------------------------------------------------------
     Function WriteConfigurationMemory14() As Boolean
         Dim i As Integer
-        txt = "コンフィグワードを書き込み中……" : UpdateInfo(0)
+        txt = "コンフィグワードを書き込み中……" : UpdateInfo(_Azure)
 
         '****** Entering program Mode *******
         If スタート() = False Then Exit Function
 
         '****** Read Configuration Memory and Device ID *******
         If CommandLoadConfig(-1) = False Then
-            txt = "Load Configuration error." : UpdateInfo(2)
+            txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
         ' Steps through offsets 0 to 8 from the configuration start. Config1 is programmed at
@@ -2002,14 +2002,14 @@ EndReadProgram:
                 If i = 8 Then ProgCycle14(CShort(Config2), "C", True) ' Write Config. word 2
             End If
             If CommandIncrement() = False Then
-                txt = "Incrementing PC error." : UpdateInfo(2)
+                txt = "Incrementing PC error." : UpdateInfo(_Yellow)
                 Exit Function
             End If
         Next
 
         '****** End Programming *******
         エンド()
-        txt = "コンフィグワードを書き込みました。" : UpdateInfo(0)
+        txt = "コンフィグワードを書き込みました。" : UpdateInfo(_Azure)
         Return (True)
     End Function
     '------------------------------------------------------------
@@ -2024,7 +2024,7 @@ EndReadProgram:
         Dim Temp As Short
 
         fault = 0
-        txt = "プログラムメモリの照合中……" : UpdateInfo(0)
+        txt = "プログラムメモリの照合中……" : UpdateInfo(_Azure)
         If ReadDevice14() = False Then Exit Function
 
         ' When the calibration word is the last program word, it is left out of the compare,
@@ -2051,10 +2051,10 @@ EndReadProgram:
 
         If fault > 0 Then
             txt = "プログラムメモリの照合に失敗しました！" & vbCrLf & fault & "ヶ所でデータが一致しません。"
-            UpdateInfo(3) : Return False
+            UpdateInfo(_OrangeRed) : Return False
         End If
 
-        txt = "プログラムメモリを照合しました。" : UpdateInfo(0)
+        txt = "プログラムメモリを照合しました。" : UpdateInfo(_Azure)
         Return True
     End Function
 
@@ -2067,7 +2067,7 @@ EndReadProgram:
         Dim n As Integer, EEDin As Integer, fault As Integer
         fault = 0
         txt = "データEEPROMの照合中……"
-        UpdateInfo(0)
+        UpdateInfo(_Azure)
         If ReadEeprom14() = False Then Exit Function
 
         ProgBarSet(0, DataSize, 0, 5)
@@ -2079,9 +2079,9 @@ EndReadProgram:
                 fault = fault + 1
                 If fault <= 10 Then
                     txt = Dec2Hex(n, 4) & "h番地のデータに不一致があります。正：" & Dec2Hex(EEData(n), 2) & "h、誤：" & Dec2Hex(EEDin, 2) & "h"
-                    UpdateInfo(2)
+                    UpdateInfo(_Yellow)
                 End If
-                If fault = 11 Then txt = "誤りが多いので記録を中止しました。" : UpdateInfo(2)
+                If fault = 11 Then txt = "誤りが多いので記録を中止しました。" : UpdateInfo(_Yellow)
             End If
             ' The form is repainted every byte so the messages appear while the loop runs.
             Main.Update()
@@ -2090,12 +2090,12 @@ EndReadProgram:
 
         If fault > 0 Then
             txt = "データEEPROMの照合に失敗しました！" & vbCrLf & fault & "ヶ所でデータが一致しません。"
-            UpdateInfo(3)
+            UpdateInfo(_OrangeRed)
 
             Return False
         End If
 
-        txt = "データEEPROMを照合しました。" : UpdateInfo(0)
+        txt = "データEEPROMを照合しました。" : UpdateInfo(_Azure)
 
         Return True
     End Function
@@ -2107,7 +2107,7 @@ EndReadProgram:
         Dim fault As Integer
         Dim m As Integer
         fault = 0
-        txt = "ユーザーIDロケーションの照合中……" : UpdateInfo(0)
+        txt = "ユーザーIDロケーションの照合中……" : UpdateInfo(_Azure)
         If ReadConfigurationMemory14(False) = False Then Exit Function ' ここでのValueは読み取った値ではなく.hexファイルの値
 
         ' PIC16F87x系は14ビットである
@@ -2117,35 +2117,35 @@ EndReadProgram:
         If (UserID1 And UserIDmask) <> ((UserID(1) * 256 + UserID(0)) And UserIDmask) Then
             txt = "ユーザーID1が一致しません。正：" & Dec2Hex(UserID1 And UserIDmask, m) & _
                 "h、誤：" & Dec2Hex((UserIDmask And (UserID(1) * 256 + UserID(0))), m) & "h"
-            UpdateInfo(2)
+            UpdateInfo(_Yellow)
             Return False
         End If
         If (UserID2 And UserIDmask) <> ((UserID(3) * 256 + UserID(2)) And UserIDmask) Then
             txt = "ユーザーID2が一致しません。正：" & Dec2Hex(UserID2 And UserIDmask, m) & _
                 "h、誤：" & Dec2Hex((UserIDmask And (UserID(3) * 256 + UserID(2))), m) & "h"
-            UpdateInfo(2)
+            UpdateInfo(_Yellow)
             Return False
         End If
         If (UserID3 And UserIDmask) <> ((UserID(5) * 256 + UserID(4)) And UserIDmask) Then
             txt = "ユーザーID3が一致しません。正：" & Dec2Hex(UserID3 And UserIDmask, m) & _
                 "h、誤：" & Dec2Hex((UserIDmask And (UserID(5) * 256 + UserID(4))), m) & "h"
-            UpdateInfo(2)
+            UpdateInfo(_Yellow)
             Return False
         End If
         If (UserID4 And UserIDmask) <> ((UserID(7) * 256 + UserID(6)) And UserIDmask) Then
             txt = "ユーザーID4が一致しません。正：" & Dec2Hex(UserID4 And UserIDmask, m) & _
                 "h、誤：" & Dec2Hex((UserIDmask And (UserID(7) * 256 + UserID(6))), m) & "h"
-            UpdateInfo(2)
+            UpdateInfo(_Yellow)
             Return False
         End If
-        txt = "ユーザーIDロケーションを照合しました。" : UpdateInfo(0)
+        txt = "ユーザーIDロケーションを照合しました。" : UpdateInfo(_Azure)
         Return (True)
     End Function
     '------------------------------------------------------------
     '   Verify configuration word with the config word in the .hex file.  (PIC14 series)
     '------------------------------------------------------------
     Function VerifyConfigurationMemory14() As Boolean
-        txt = "コンフィグワードの照合中……" : UpdateInfo(0)
+        txt = "コンフィグワードの照合中……" : UpdateInfo(_Azure)
         If ReadConfigurationMemory14(False) = False Then Exit Function ' ここでのValueは読み取った値ではなく.hexファイルの値
 
         ' Only bits set in CFG1 are compared on both sides, so other bits may differ; the message
@@ -2153,18 +2153,18 @@ EndReadProgram:
         If (CFG1 And Config1) <> (CFG1 And ((CfgH(0) * 256) + CfgL(0))) Then
             txt = Dec2Hex(Cfg1Addr, 4) & "h番地で照合のエラーがありました。" & _
                 "正：" & Dec2Hex(Config1, 4) & "h、誤：" & Dec2Hex((CfgH(0) * 256) + CfgL(0), 4) & " h(コンフィグワード)"
-            UpdateInfo(2) : Return False
+            UpdateInfo(_Yellow) : Return False
         End If
         If Cfg2Addr > 0 Then
             ' Config word 2 is checked only when Cfg2Addr is above 0, masked by CFG2.
             If (CFG2 And Config2) <> (CFG2 And ((CfgH(1) * 256) + CfgL(1))) Then
                 txt = Dec2Hex(Cfg2Addr, 4) & "h番地で照合のエラーがありました。" & _
                      "正：" & Dec2Hex(Config2, 4) & "h、誤：" & Dec2Hex((CfgH(1) * 256) + CfgL(1), 4) & " h(コンフィグワード２)"
-                UpdateInfo(2) : Return False
+                UpdateInfo(_Yellow) : Return False
             End If
         End If
 
-        txt = "コンフィグワードを照合しました。" : UpdateInfo(0)
+        txt = "コンフィグワードを照合しました。" : UpdateInfo(_Azure)
         Return (True)
     End Function
     '------------------------------------------------------------
@@ -2179,13 +2179,13 @@ EndReadProgram:
         Dim i, j As Integer, Temp As Integer
 
         '************ check for Code Protection ************
-        txt = DevName & " が空白かどうかを調べています。" : UpdateInfo(0)
+        txt = DevName & " が空白かどうかを調べています。" : UpdateInfo(_Azure)
         If ReadDevice14() = False Then Exit Function
 
         ' Uses the bufConfig1 backup taken by ReadDevice14. Protected program memory can't be
         ' checked, so the function stops here with False.
         If (bufConfig1 And CP) <> CP Then
-            txt = "プログラムメモリは読み取れないように保護(コードプロテクト)されています！" : UpdateInfo(2)
+            txt = "プログラムメモリは読み取れないように保護(コードプロテクト)されています！" : UpdateInfo(_Yellow)
             txt = "ブランクチェックすることができません！" : MsgBox(txt, vbExclamation)
             Exit Function
         End If
@@ -2193,12 +2193,12 @@ EndReadProgram:
         '********************* Configuration memory blank check **********************
         If ((CfgH(0) * 256 + CfgL(0)) And CFG1) <> CFG1 Then
             ' A configuration word counts as blank when every bit in CFG1 reads 1.
-            txt = "コンフィグワードは空白ではありません（" & Dec2Hex((CfgH(0) * 256 + CfgL(0)), 4) & "hに設定されています）。" : UpdateInfo(2)
+            txt = "コンフィグワードは空白ではありません（" & Dec2Hex((CfgH(0) * 256 + CfgL(0)), 4) & "hに設定されています）。" : UpdateInfo(_Yellow)
             Exit Function
         End If
         If Cfg2Addr > 0 Then
             If ((CfgH(1) * 256 + CfgL(1)) And CFG2) <> CFG2 Then
-                txt = "コンフィグワード２はブランク時の状態ではありません（" & Dec2Hex((CfgH(1) * 256 + CfgL(1)), 4) & "hに設定されています）。" : UpdateInfo(2)
+                txt = "コンフィグワード２はブランク時の状態ではありません（" & Dec2Hex((CfgH(1) * 256 + CfgL(1)), 4) & "hに設定されています）。" : UpdateInfo(_Yellow)
                 Exit Function
             End If
         End If
@@ -2209,7 +2209,7 @@ EndReadProgram:
             ' A user ID is blank when all bits in UserIDmask are 1. The message numbers the IDs
             ' from 0.
             If ((UserID(2 * i + 1) * 256 + UserID(2 * i)) And UserIDmask) <> UserIDmask Then
-                txt = "ユーザーID" & i & "はブランクではありません。" : UpdateInfo(2) : Exit Function
+                txt = "ユーザーID" & i & "はブランクではありません。" : UpdateInfo(_Yellow) : Exit Function
             End If
         Next
 
@@ -2228,7 +2228,7 @@ EndReadProgram:
             Temp = CodeInDev(2 * i + 1) * 256 + CodeInDev(2 * i)
             If Temp <> &H3FFFS Then
                 txt = Dec2Hex(i, 4) & "h番地はブランクではありません（" & Dec2Hex(Temp, 4) & "hが書き込まれています）。"
-                UpdateInfo(2)
+                UpdateInfo(_Yellow)
                 If Cal1Addr > 0 And Cal1Addr < 8192 Then CodeSize = CodeSize + 1
                 ProgBarStop()
                 Exit Function
@@ -2240,7 +2240,7 @@ EndReadProgram:
 
         '********************* EEPROM data blank check **********************
         If (CPD > 0) And ((CfgH(0) * 256 + CfgL(0)) And CPD) <> CPD Then
-            txt = "データEEPROMは読み取れないように保護(コードプロテクト)されています！" : UpdateInfo(2)
+            txt = "データEEPROMは読み取れないように保護(コードプロテクト)されています！" : UpdateInfo(_Yellow)
             txt = "ブランクチェックすることができません！" : MsgBox(txt, vbExclamation)
             Exit Function
         End If
@@ -2255,7 +2255,7 @@ EndReadProgram:
                 ' An erased EEPROM byte reads FFh.
                 If Temp <> &HFFS Then
                     txt = "データEEPROMは空白ではありません！" & vbCrLf & Dec2Hex(i, 4) & "h 番地に " & Dec2Hex(Temp, 2) & "h のデータが書き込まれています）。"
-                    UpdateInfo(2)
+                    UpdateInfo(_Yellow)
                     ProgBarStop()
                     Exit Function
                 End If
@@ -2263,7 +2263,7 @@ EndReadProgram:
             ProgBarStop()
         End If
 
-        txt = DevName & " は未使用または消去された状態です。" : UpdateInfo(1)
+        txt = DevName & " は未使用または消去された状態です。" : UpdateInfo(_LimeGreen)
         Return True
     End Function
 
