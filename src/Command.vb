@@ -137,11 +137,11 @@ Module Command
         ' ********** Output PGC, PGMDAT(Write) *********************************************************************
         For i = 0 To CycleNum - 1
             If (Tmpdata And &H1) = &H1 Then
-                FT_Out_Buffer(i * 2 + 0 + StartPoint) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1 + StartPoint) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0 + StartPoint) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1 + StartPoint) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0 + StartPoint) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1 + StartPoint) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0 + StartPoint) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1 + StartPoint) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             Tmpdata = Tmpdata >> 1
         Next
@@ -164,7 +164,7 @@ Module Command
         ' One buffer byte per wait unit, with clock and data low. Example: iWait 4000 adds 4000
         ' bytes.
         For i = 0 To iWait - 1
-            FT_Out_Buffer(i + StartPoint) = 4 + _PGC_Lo + _PGD_Lo
+            FT_Out_Buffer(i + StartPoint) = _VPP + _PGC_Lo + _PGD_Lo
         Next
         retpoint = StartPoint + iWait
         Return retpoint
@@ -199,11 +199,11 @@ Module Command
                 ' The command is built from index 0 and overwrites whatever the buffer held there.
                 For i = 0 To 5
                     If ((tmp And &H1) = &H1) Then
-                        FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                        FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
                     Else
-                        FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                        FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
                     End If
                     tmp >>= 1
                 Next
@@ -336,11 +336,11 @@ Module Command
         CmdTmp = LoadProg
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -349,11 +349,11 @@ Module Command
         Tmpdata = (data << 1) And &H7FFE
         For i = 0 To 15
             If ((Tmpdata And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 12) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 13) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 12) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 13) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 12) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 13) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 12) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 13) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             Tmpdata = Tmpdata >> 1
         Next
@@ -363,11 +363,11 @@ Module Command
             CmdTmp = Increment
             For i = 0 To 5
                 If ((CmdTmp And &H1) = &H1) Then
-                    FT_Out_Buffer(i * 2 + 44) = 4 + _PGC_Hi + _PGD_Hi
-                    FT_Out_Buffer(i * 2 + 45) = 4 + _PGC_Lo + _PGD_Hi
+                    FT_Out_Buffer(i * 2 + 44) = _VPP + _PGC_Hi + _PGD_Hi
+                    FT_Out_Buffer(i * 2 + 45) = _VPP + _PGC_Lo + _PGD_Hi
                 Else
-                    FT_Out_Buffer(i * 2 + 44) = 4 + _PGC_Hi + _PGD_Lo
-                    FT_Out_Buffer(i * 2 + 45) = 4 + _PGC_Lo + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 44) = _VPP + _PGC_Hi + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 45) = _VPP + _PGC_Lo + _PGD_Lo
                 End If
                 CmdTmp = CmdTmp >> 1
             Next
@@ -393,11 +393,11 @@ Module Command
         CmdTmp = LoadData
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -406,11 +406,11 @@ Module Command
         Tmpdata = (data << 1) And &H7FFE
         For i = 0 To 15
             If ((Tmpdata And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 12) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 13) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 12) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 13) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 12) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 13) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 12) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 13) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             Tmpdata = Tmpdata >> 1
         Next
@@ -420,11 +420,11 @@ Module Command
             CmdTmp = Increment
             For i = 0 To 5
                 If ((CmdTmp And &H1) = &H1) Then
-                    FT_Out_Buffer(i * 2 + 44) = 4 + _PGC_Hi + _PGD_Hi
-                    FT_Out_Buffer(i * 2 + 45) = 4 + _PGC_Lo + _PGD_Hi
+                    FT_Out_Buffer(i * 2 + 44) = _VPP + _PGC_Hi + _PGD_Hi
+                    FT_Out_Buffer(i * 2 + 45) = _VPP + _PGC_Lo + _PGD_Hi
                 Else
-                    FT_Out_Buffer(i * 2 + 44) = 4 + _PGC_Hi + _PGD_Lo
-                    FT_Out_Buffer(i * 2 + 45) = 4 + _PGC_Lo + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 44) = _VPP + _PGC_Hi + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 45) = _VPP + _PGC_Lo + _PGD_Lo
                 End If
                 CmdTmp = CmdTmp >> 1
             Next
@@ -457,11 +457,11 @@ Module Command
                 CmdTmp = Increment
                 For i = 0 To 5
                     If ((CmdTmp And &H1) = &H1) Then
-                        FT_Out_Buffer(i * 2 + 0 + j * 12) = 4 + _PGC_Hi + _PGD_Hi
-                        FT_Out_Buffer(i * 2 + 1 + j * 12) = 4 + _PGC_Lo + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 0 + j * 12) = _VPP + _PGC_Hi + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 1 + j * 12) = _VPP + _PGC_Lo + _PGD_Hi
                     Else
-                        FT_Out_Buffer(i * 2 + 0 + j * 12) = 4 + _PGC_Hi + _PGD_Lo
-                        FT_Out_Buffer(i * 2 + 1 + j * 12) = 4 + _PGC_Lo + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 0 + j * 12) = _VPP + _PGC_Hi + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 1 + j * 12) = _VPP + _PGC_Lo + _PGD_Lo
                     End If
                     CmdTmp = CmdTmp >> 1
                 Next
@@ -481,11 +481,11 @@ Module Command
         CmdTmp = Increment
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -502,11 +502,11 @@ Module Command
         CmdTmp = BeginProg
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -519,11 +519,11 @@ Module Command
         CmdTmp = EndProg
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -538,11 +538,11 @@ Module Command
         CmdTmp = BeginProgOnly
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -559,11 +559,11 @@ Module Command
         End If
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
@@ -629,19 +629,19 @@ Module Command
         ' ********** Select CMD *********************************************************************
         For i = 0 To 5
             If ((CmdTmp And &H1) = &H1) Then
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
             Else
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             End If
             CmdTmp = CmdTmp >> 1
         Next
 
         ' ********** Read Data *********************************************************************
         For i = 0 To 15
-            FT_Out_Buffer(i * 2 + 12) = 4 + _PGC_Hi + _PGD_Lo
-            FT_Out_Buffer(i * 2 + 13) = 4 + _PGC_Lo + _PGD_Lo
+            FT_Out_Buffer(i * 2 + 12) = _VPP + _PGC_Hi + _PGD_Lo
+            FT_Out_Buffer(i * 2 + 13) = _VPP + _PGC_Lo + _PGD_Lo
         Next
 
         ' ********** Get Data Procedure *********************************************************************
@@ -709,11 +709,11 @@ Module Command
                 ' ********** for PicPro *********************************************************************
                 For i = 0 To CycleNum - 1
                     If ((tmp And &H1) = &H1) Then
-                        FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Hi
-                        FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Hi
                     Else
-                        FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                        FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
                     End If
                     tmp >>= 1
                 Next i
@@ -766,8 +766,8 @@ Module Command
             FT_Reset()
 
             For i = 0 To 15
-                FT_Out_Buffer(i * 2 + 0) = 4 + _PGC_Hi + _PGD_Lo
-                FT_Out_Buffer(i * 2 + 1) = 4 + _PGC_Lo + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 0) = _VPP + _PGC_Hi + _PGD_Lo
+                FT_Out_Buffer(i * 2 + 1) = _VPP + _PGC_Lo + _PGD_Lo
             Next
             Write_Data_Bytes(16 * 2)
             Read_Data_Bytes(16 * 2)
@@ -802,30 +802,30 @@ Module Command
                 ' ********** Select CMD *********************************************************************
                 For i = 0 To 5
                     If ((CmdTmp And &H1) = &H1) Then
-                        FT_Out_Buffer(i * 2 + 0 + i2 * 56) = 4 + _PGC_Hi + _PGD_Hi
-                        FT_Out_Buffer(i * 2 + 1 + i2 * 56) = 4 + _PGC_Lo + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 0 + i2 * 56) = _VPP + _PGC_Hi + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 1 + i2 * 56) = _VPP + _PGC_Lo + _PGD_Hi
                     Else
-                        FT_Out_Buffer(i * 2 + 0 + i2 * 56) = 4 + _PGC_Hi + _PGD_Lo
-                        FT_Out_Buffer(i * 2 + 1 + i2 * 56) = 4 + _PGC_Lo + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 0 + i2 * 56) = _VPP + _PGC_Hi + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 1 + i2 * 56) = _VPP + _PGC_Lo + _PGD_Lo
                     End If
                     CmdTmp = CmdTmp >> 1
                 Next
 
                 ' ********** Read Data *********************************************************************
                 For i = 0 To 15
-                    FT_Out_Buffer(i * 2 + 12 + i2 * 56) = 4 + _PGC_Hi + _PGD_Lo
-                    FT_Out_Buffer(i * 2 + 13 + i2 * 56) = 4 + _PGC_Lo + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 12 + i2 * 56) = _VPP + _PGC_Hi + _PGD_Lo
+                    FT_Out_Buffer(i * 2 + 13 + i2 * 56) = _VPP + _PGC_Lo + _PGD_Lo
                 Next
 
                 ' ********** Increment *********************************************************************
                 CmdTmp = Increment
                 For i = 0 To 5
                     If ((CmdTmp And &H1) = &H1) Then
-                        FT_Out_Buffer(i * 2 + 44 + i2 * 56) = 4 + _PGC_Hi + _PGD_Hi
-                        FT_Out_Buffer(i * 2 + 45 + i2 * 56) = 4 + _PGC_Lo + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 44 + i2 * 56) = _VPP + _PGC_Hi + _PGD_Hi
+                        FT_Out_Buffer(i * 2 + 45 + i2 * 56) = _VPP + _PGC_Lo + _PGD_Hi
                     Else
-                        FT_Out_Buffer(i * 2 + 44 + i2 * 56) = 4 + _PGC_Hi + _PGD_Lo
-                        FT_Out_Buffer(i * 2 + 45 + i2 * 56) = 4 + _PGC_Lo + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 44 + i2 * 56) = _VPP + _PGC_Hi + _PGD_Lo
+                        FT_Out_Buffer(i * 2 + 45 + i2 * 56) = _VPP + _PGC_Lo + _PGD_Lo
                     End If
                     CmdTmp = CmdTmp >> 1
                 Next

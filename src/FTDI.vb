@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The FT232R programmer: FTDI's D2XX library drives the chip in synchronous bit-bang mode, so
 ''' every byte written sets the pins and queues one sample of them to read back. Pins: D0 = PGC,
-''' D1 = PGD out, D2 = VPP, D3 = PGD read back; each byte the programs build is 4 + clock + data.
+''' D1 = PGD out, D2 = VPP, D3 = PGD read back; each byte the programs build is _VPP + clock + data.
 ''' </summary>
 Module FTDI
 
