@@ -50,7 +50,7 @@ Module Prog14
         ' Erase device...
         If スタート() = False Then Exit Function
         '****** Entering Program Mode *******
-        Send_ICSP_Command(9)      ' 09hコマンドを送って消去モードへ
+        Send_ICSP_Command(BulkEraseProg) ' 09hコマンドを送って消去モードへ
         us(Tera)                  ' アドレスに消去フッラグが立つのを待つ
         エンド()
         ' The erase command is sent twice, first with the PC in program memory and then after Load
@@ -62,13 +62,13 @@ Module Prog14
             txt = "Load Configuration error." : UpdateInfo(_Yellow)
             Exit Function
         End If
-        Send_ICSP_Command(9)      ' 09hコマンドを送って消去モードへ
+        Send_ICSP_Command(BulkEraseProg) ' 09hコマンドを送って消去モードへ
         us(Tera)                  ' アドレスに消去フッラグが立つのを待つ
         エンド()
         ' A third session sends 0Bh and waits Tera before programming mode is closed.
         If スタート() = False Then Exit Function
         '***** Erasing data EEPROM *****
-        Send_ICSP_Command(11)    ' 0Bh - Disable writes
+        Send_ICSP_Command(BulkEraseData)
         us(Tera)                 ' 遅延 ( .1 second or longer)
         '***** End Programming *****
         エンド()
@@ -141,16 +141,16 @@ Module Prog14
         If CommandIncrementN(7) = False Then Exit Function
         ' Seven increments from the configuration start reach offset 7, the word CP_CPD_Check
         ' reads as the configuration word.
-        Send_ICSP_Command(1)     ' 01h - Begin erase program memory (P6)
-        Send_ICSP_Command(7)     ' 07h - Begin Programming
-        Send_ICSP_Command(8)     ' 08h - End Programming
+        Send_ICSP_Command(BulkEraseSetup1)     ' 01h - Begin erase program memory (P6)
+        Send_ICSP_Command(BulkEraseSetup2)
+        Send_ICSP_Command(BeginProg)
         us(Tera + Tprog)         ' about 4.5ms delay
 
-        Send_ICSP_Command(1)
-        Send_ICSP_Command(7)     ' Begin programing (internal timing)
+        Send_ICSP_Command(BulkEraseSetup1)
+        Send_ICSP_Command(BulkEraseSetup2)
         CommandLoadData(&H3FFFS)  ' 0x3FFF
-        Send_ICSP_Command(11)     ' Clear WR bit
-        Send_ICSP_Command(8)      ' 08h - End Programming
+        Send_ICSP_Command(BulkEraseData)
+        Send_ICSP_Command(BeginProg)
         us(Tera)                 ' Delay.. 0.1 second or longer
 
         '***** End Programming *****
@@ -302,7 +302,7 @@ Module Prog14
                 FT_Reset()
                 ProgBarSet(0, CodeSize, 0, 1)
                 For m = 0 To BlockCount - 1
-                    Input_ICSP_DATA_BB(4, 1023)
+                    Input_ICSP_DATA_BB(ReadProg, 1023)
                     Get_USB_Device_Queue_Status()
                     ' Each word takes 56 bytes in FT_In_Buffer, so a 1024-word block is 1024 × 56
                     ' = 57344 bytes.
@@ -338,7 +338,7 @@ Module Prog14
             Case &H4S     ' Read data by the conventional method (using ICSPCLKpin and ICSPDAT pin)
                 ProgBarSet(0, CodeSize, 0, 1)
                 For Counter = 0 To CodeSize
-                    Send_ICSP_Command(4)
+                    Send_ICSP_Command(ReadProg)
                     Input_ICSP_DATA(データビット)
                     Bin2Hex()
                     CodeInDev(2 * Counter + 0) = Lsb
@@ -424,7 +424,7 @@ EndReadProgram:
 
                 If _Data_Hi > 0 Then Mask = _Data_Hi Else Mask = _Data_Lo
                 FT_Reset()
-                Input_ICSP_DATA_BB(4, NumWords) 'Loading NumWords Command
+                Input_ICSP_DATA_BB(ReadProg, NumWords) 'Loading NumWords Command
                 ' (10 + 1) × 56 = 616 bytes, using the same 56 bytes per word as ReadDevice14.
                 Read_Data_Bytes((NumWords + 1) * 56)    '(N*56) bytes
 
@@ -447,7 +447,7 @@ EndReadProgram:
 
                 ProgBarSet(0, NumWords, 0, 1)
                 For m = 0 To NumWords
-                    Send_ICSP_Command(4)
+                    Send_ICSP_Command(ReadProg)
                     Input_ICSP_DATA(データビット)
                     Bin2Hex()
                     TestMemData(2 * m + 0) = Lsb
@@ -604,12 +604,12 @@ EndReadProgram:
                 ProgBarSet(0, DataSize, 0, 2)
                 ' DataSize is the last EEPROM address, so DataSize + 1 bytes are read.
                 For n = 0 To DataSize
-                    Send_ICSP_Command(5)   ' 5 Begin programing (internal timing)
+                    Send_ICSP_Command(ReadData)
                     Input_ICSP_DATA(データビット)
                     Bin2Hex()
                     EEDataInDev(n) = Lsb
                     EEDataInDev(n + 1) = Msb
-                    Send_ICSP_Command(6)   ' 6 End the Programing cycle
+                    Send_ICSP_Command(Increment)
                     ProgBarStart(n)
                 Next
                 ProgBarStop()
@@ -617,7 +617,7 @@ EndReadProgram:
             Case &H10S
                 If _Data_Hi > 0 Then Mask = _Data_Hi Else Mask = _Data_Lo
                 FT_Reset()
-                Input_ICSP_DATA_BB(5, DataSize + 1)
+                Input_ICSP_DATA_BB(ReadData, DataSize + 1)
                 ProgBarSet(0, DataSize, 0, 2)
                 Get_USB_Device_Queue_Status()
                 ' (DataSize + 1) × 56 bytes are requested, using 56 per byte as for program words.
@@ -1187,8 +1187,8 @@ EndReadProgram:
                         ' Each pair is built as one pulse buffer, and PulseCount is the running
                         ' length returned by each SendDataBB call. A blank pair still sends two
                         ' 6-bit 06h increments to keep the PC in step with the buffer.
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '0x06 or 0x00
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '0x07
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '0x06 or 0x00
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)
                         CodeCounter = CodeCounter + 4
                     Else
 
@@ -1199,24 +1199,24 @@ EndReadProgram:
                             CodeCounter = CodeCounter + 2
 
                             '****************** End of Data check ***********************
-                            PulseCount = SendDataBB(2, 6, PulseCount)          'load data
+                            PulseCount = SendDataBB(LoadProg, 6, PulseCount)          'load data
                             PulseCount = SendDataBB(HexRead, 14, PulseCount)    'send 14 bits
 
                             ' Second word will be 0x06
                             If j = 0 Then
                                 ' The PC steps between the two loads but not after the second, so
                                 ' both words are latched before programming starts.
-                                PulseCount = SendDataBB(6, 6, PulseCount)          'increment pc
+                                PulseCount = SendDataBB(Increment, 6, PulseCount)          'increment pc
                             End If
                         Next                                               '050217
 
 
                         ' The Tprog wait is encoded as pulses inside the same buffer, not as a
                         ' delay on the host side.
-                        PulseCount = SendDataBB(24, 6, PulseCount)          'turn-on program pin
+                        PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)          'turn-on program pin
                         PulseCount = WaitUsBB(Tprog, PulseCount)           ' Delay
                         PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)   'turn off program pin
-                        PulseCount = SendDataBB(6, 6, PulseCount)          'increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)          'increment pc
                     End If
 
                     ' The buffer is sent and the same number of bytes read back before the next
@@ -1391,10 +1391,10 @@ EndReadProgram:
 
                     ' If Data = 3FFFh(3FFFh,3FFFh,3FFFh,3FFFh) then skip writing
                     If DL = &H4F8S Then
-                        PulseCount = SendDataBB(6, 6, PulseCount)            ' command 0x06 or 0x00
-                        PulseCount = SendDataBB(6, 6, PulseCount)            ' command 0x06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            ' increment pc
-                        PulseCount = SendDataBB(6, 6, PulseCount)            ' increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            ' command 0x06 or 0x00
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            ' command 0x06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            ' increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            ' increment pc
                         ByteCounter = ByteCounter + 8
                     Else
 
@@ -1403,18 +1403,18 @@ EndReadProgram:
                             ByteCounter = ByteCounter + 2
                             '****************** End of Data check ***********************
 
-                            PulseCount = SendDataBB(2, 6, PulseCount)          'load data
+                            PulseCount = SendDataBB(LoadProg, 6, PulseCount)          'load data
                             PulseCount = SendDataBB(HexRead, 14, PulseCount)   'send 14 bits
                             ' Except 4th load data increment pc
                             If j < 3 Then
-                                PulseCount = SendDataBB(6, 6, PulseCount)          'increment pc
+                                PulseCount = SendDataBB(Increment, 6, PulseCount)          'increment pc
                             End If
                         Next
 
-                        PulseCount = SendDataBB(24, 6, PulseCount)          'turn-on program pin
+                        PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)          'turn-on program pin
                         PulseCount = WaitUsBB(Tprog, PulseCount)         ' Delay
                         PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)   'turn off program pin
-                        PulseCount = SendDataBB(6, 6, PulseCount)          'increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)          'increment pc
                     End If
                     Write_Data_Bytes(PulseCount)
                     Read_Data_Bytes(PulseCount)
@@ -1555,14 +1555,14 @@ EndReadProgram:
 
                     ' If Data = 3FFFh(3FFFh,3FFFh,3FFFh,3FFFh) then skip writing
                     If DL = &H9F0S Then
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '00 or 06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
-                        PulseCount = SendDataBB(6, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '00 or 06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)            '06
                         ByteCounter = ByteCounter + 16
                     Else
 
@@ -1576,19 +1576,19 @@ EndReadProgram:
                             HexRead = Msb * 256 + Lsb
                             ByteCounter = ByteCounter + 2
                             '****************** End of Data check ***********************
-                            PulseCount = SendDataBB(2, 6, PulseCount)         'load data
+                            PulseCount = SendDataBB(LoadProg, 6, PulseCount)         'load data
                             PulseCount = SendDataBB(HexRead, 14, PulseCount)   'send 14 bits
                             ' Except 8th load data increment pc
                             If j < 7 Then
-                                PulseCount = SendDataBB(6, 6, PulseCount)       'increment pc
+                                PulseCount = SendDataBB(Increment, 6, PulseCount)       'increment pc
                             End If
 
                         Next
 
-                        PulseCount = SendDataBB(24, 6, PulseCount)          'turn-on program pin
+                        PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)          'turn-on program pin
                         PulseCount = WaitUsBB(Tprog, PulseCount)         ' Delay
                         PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)   'turn off program pin
-                        PulseCount = SendDataBB(6, 6, PulseCount)          'increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)          'increment pc
                     End If
                     Write_Data_Bytes(PulseCount)
                     Read_Data_Bytes(PulseCount)
@@ -1748,7 +1748,7 @@ EndReadProgram:
                     ' If Data = 3FFFh(3FFFh, 3FFFh) then skip writing
                     If DL = (318 * Latch) Then
                         For j = 0 To Latch - 1
-                            PulseCount = SendDataBB(6, 6, PulseCount)            ' send 6 6
+                            PulseCount = SendDataBB(Increment, 6, PulseCount)            ' send 6 6
                         Next
                         ByteCounter = ByteCounter + (Latch * 2)
                     Else
@@ -1764,17 +1764,17 @@ EndReadProgram:
                             ByteCounter = ByteCounter + 2
                             '********end of Data check *********
 
-                            PulseCount = SendDataBB(2, 6, PulseCount)          'load data
+                            PulseCount = SendDataBB(LoadProg, 6, PulseCount)          'load data
                             PulseCount = SendDataBB(HexRead, 14, PulseCount)   'send 14 bits
                             If j < (Latch - 1) Then
-                                PulseCount = SendDataBB(6, 6, PulseCount)           ' Increment PC
+                                PulseCount = SendDataBB(Increment, 6, PulseCount)           ' Increment PC
                             End If
                         Next                                               '050217
 
-                        PulseCount = SendDataBB(24, 6, PulseCount)          'turn-on program pin
+                        PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)          'turn-on program pin
                         PulseCount = WaitUsBB(Tprog, PulseCount)         ' Delay
                         PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)    ' End Programming 
-                        PulseCount = SendDataBB(6, 6, PulseCount)           ' increment pc
+                        PulseCount = SendDataBB(Increment, 6, PulseCount)           ' increment pc
                     End If
                     Write_Data_Bytes(PulseCount)
                     Read_Data_Bytes(PulseCount)
@@ -1898,9 +1898,9 @@ EndReadProgram:
 
                 ' For these four devices, an extra 08h / TprogC / 17h cycle runs right after Load
                 ' Configuration, before any ID is loaded.
-                Send_ICSP_Command(8)    ' Begin the Programming cycle
+                Send_ICSP_Command(BeginProg)    ' Begin the Programming cycle
                 us(TprogC)               ' Wait Tprog 2 for programing
-                Send_ICSP_Command(23)    ' 17h - End the Programing cycle
+                Send_ICSP_Command(EndProg_17)    ' 17h - End the Programing cycle
             Case Else
                 '****** Read Configuration Memory and Device ID *******
                 If CommandLoadConfig(-1) = False Then
@@ -1942,9 +1942,9 @@ EndReadProgram:
                 End If
                 CommandLoadProg(UserID4 Or UserIDUpper)
 
-                Send_ICSP_Command(24)    ' 18h - Begin the Programming Cycle
+                Send_ICSP_Command(BeginProgOnly)    ' 18h - Begin the Programming Cycle
                 us(TprogC)               ' Wait Tprog 2 for programing
-                Send_ICSP_Command(23)    ' 17h - End the Programing Cycle
+                Send_ICSP_Command(EndProg_17)    ' 17h - End the Programing Cycle
 
             Case Else
                 ' Write User ID1 at the first user address of Configuration memory
