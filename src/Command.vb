@@ -869,15 +869,15 @@ Module Command
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
-            Case 0                                              ' Internal Timing
+            Case BeginOnly                                      ' Internal Timing
                 If ((CommandInternalTiming(BeginProg, TprogTmp)) = False) Then
                     Return (False)
                 End If
-            Case 1                                              ' External Timing
+            Case Begin_Wait_End                                 ' External Timing
                 If ((CommandExternalTiming(BeginProgOnly, EndProgCmd, TprogTmp)) = False) Then
                     Return (False)
                 End If
-            Case 2
+            Case Begin_Both
                 If ((MemType = "U") Or (MemType = "C")) Then      ' User ID or Config
                     If ((CommandInternalTiming(BeginProg, TprogTmp)) = False) Then
                         Return (False)
@@ -937,17 +937,17 @@ Module Command
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
-            ' Case 2 is handled like internal timing here. In ProgCycle14, data memory under case
-            ' 2 uses external timing.
-            Case 2
+            ' Begin_Both is handled like internal timing here. In ProgCycle14, data memory under
+            ' Begin_Both uses external timing.
+            Case Begin_Both
                 If ((CommandInternalTiming(BeginProg, TprogD)) = False) Then
                     Return (False)
                 End If
-            Case 0
+            Case BeginOnly
                 If ((CommandInternalTiming(BeginProg, TprogD)) = False) Then
                     Return (False)
                 End If
-            Case 1
+            Case Begin_Wait_End
                 If ((CommandExternalTiming(BeginProgOnly, EndProgCmd, TprogD)) = False) Then
                     Return (False)
                 End If
@@ -1003,14 +1003,14 @@ Module Command
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
-            Case 0
+            Case BeginOnly
                 waittime = SendDataBB(BeginProg, 6, waittime)
                 waittime = WaitUsBB(TprogTmp, waittime)
-            Case 1
+            Case Begin_Wait_End
                 waittime = SendDataBB(BeginProgOnly, 6, waittime)
                 waittime = WaitUsBB(TprogTmp, waittime)
                 waittime = SendDataBB(EndProgCmd, 6, waittime)
-            Case 2
+            Case Begin_Both
                 If ((MemType = "U") Or (MemType = "C")) Then
                     waittime = SendDataBB(BeginProg, 6, waittime)
                     waittime = WaitUsBB(TprogTmp, waittime)
@@ -1063,14 +1063,14 @@ Module Command
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
-            Case 0
+            Case BeginOnly
                 waittime = SendDataBB(BeginProg, 6, waittime)
                 waittime = WaitUsBB(TprogTmp, waittime)
-            Case 1
+            Case Begin_Wait_End
                 waittime = SendDataBB(BeginProgOnly, 6, waittime)
                 waittime = WaitUsBB(TprogTmp, waittime)
                 waittime = SendDataBB(EndProgCmd, 6, waittime)
-            Case 2
+            Case Begin_Both
                 If ((MemType = "U") Or (MemType = "C")) Then
                     waittime = SendDataBB(BeginProg, 6, waittime)
                     waittime = WaitUsBB(TprogTmp, waittime)

@@ -5,7 +5,7 @@ Module Device
     ''' </summary>
     Public Sub Get_16F84A()
 
-        Family = &H16F
+        Family = PIC16F
         UserIDadr = &H2000
         UserIDsize = 4
         UserIDmask = &H7F
@@ -38,9 +38,9 @@ Module Device
         TprogLv = 0
         TeraLv = 0
         EndProgCmd = 0
-        ProgCycle = 0
+        ProgCycle = BeginOnly
 
-        EraseAlgo = &H628 '?EraseAlgo2
+        EraseAlgo = _16F62X
 
         UserID1 = &HFF '初期値
         UserID2 = &HFF '初期値
@@ -58,7 +58,7 @@ Module Device
     ''' </summary>
     Public Sub Get16F1XXX()
 
-        Family = &H16E
+        Family = PIC16E
         UserIDadr = &H8000
         UserIDsize = 4
         UserIDmask = &H7F
@@ -78,8 +78,8 @@ Module Device
         TprogLv = 2500
         TeraLv = 6000
         EndProgCmd = &HA
-        ProgCycle = 0
-        EraseAlgo = &H1900  '?EraseAlgo3
+        ProgCycle = BeginOnly
+        EraseAlgo = _16F1XXX
         CP = &H80
         CPD = &H100 '?CPB?
         CFG1 = &H3FFF

@@ -2344,11 +2344,11 @@ Public Class Main
         ' operation.
         Select Case EraseAlgo
 
-            Case &H688, &H1900          ' PIC12F6XX, PIC16F6XX
+            Case _12F6XX_16F6XX, _16F1XXX  ' PIC12F6XX, PIC16F6XX
 
                 If Not BulkErase_12F6XX_16F6XX() Then Return False
 
-            Case &H628                  ' PIC16F62X
+            Case _16F62X                ' PIC16F62X
 
                 If Not BulkErase_16F62X() Then Return False
 
@@ -2388,7 +2388,7 @@ Public Class Main
         End If
 
         ' Protected memory cannot be compared, so verification returns 0 before any comparison.
-        If CP_CPD_Check(1) Then                        ' 保護(コードプロテクト)されている場合
+        If CP_CPD_Check(_Code) Then                   ' 保護(コードプロテクト)されている場合
 
             MainH.txt = "プログラムメモリは保護(コードプロテクト)されているので照合できません。"
 
@@ -2409,7 +2409,7 @@ Public Class Main
         '----------------------------------------------
         If DataSize > 0 Then                            ' データメモリーが定義されているデバイスの場合
 
-            If CP_CPD_Check(64) Then                    ' データメモリーが保護(コードプロテクト)されている場合
+            If CP_CPD_Check(_DataEE) Then               ' データメモリーが保護(コードプロテクト)されている場合
 
                 MainH.txt = "データEEPROMは保護(コードプロテクト)されていますので照合できません。"
 

@@ -16,7 +16,7 @@ Module Prog14
         txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
-        If CP_CPD_Check(&H1S) = True Then
+        If CP_CPD_Check(_Code) = True Then
             CPCheck = True
             ' The main form is disabled while the confirmation box is open and re-enabled on both
             ' the cancel and the continue paths; any new exit here must re-enable it too.
@@ -33,7 +33,7 @@ Module Prog14
         End If
         ' CP_CPD_Check enters and leaves programming mode itself, so each check is a separate
         ' session run before the erase starts.
-        If CP_CPD_Check(&H40S) = True Then
+        If CP_CPD_Check(_DataEE) = True Then
             DCheck = True
             Main.Enabled = False
             ans = MsgBox("データEEPROMのコードプロテクトを解除します。" & vbCrLf _
@@ -94,7 +94,7 @@ Module Prog14
         txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
-        If CP_CPD_Check(&H1S) = True Then
+        If CP_CPD_Check(_Code) = True Then
             CPCheck = True
             Main.Enabled = False
             ans = MsgBox("プログラムメモリのコードプロテクトを解除します。" & vbCrLf _
@@ -113,7 +113,7 @@ Module Prog14
 
             ' PIC16F84A skips the data EEPROM protection prompt; every other device in this group
             ' is asked about CPD as well.
-            If CP_CPD_Check(&H40S) = True Then
+            If CP_CPD_Check(_DataEE) = True Then
                 DCheck = True
                 Main.Enabled = False
                 ans = MsgBox("データEEPROMのコードプロテクトを解除します。" & vbCrLf _
@@ -200,7 +200,7 @@ Module Prog14
 
         '****** ここからコードプロテクトのチェック ******
         Select Case Mem
-            Case &H0S                         ' CP, CPD both
+            Case _Both                        ' CP, CPD both
                 ' Protection bits are active low: memory is protected when any CP bit reads 0,
                 ' i.e. (word And CP) <> CP. A mask of 0 turns the test off for devices without
                 ' that bit.
@@ -212,12 +212,12 @@ Module Prog14
                     txt = "データEEPROMはコードプロテクトされています！"
                     UpdateInfo(_Yellow) : Return True
                 End If
-            Case &H1S                         ' CP only (e.g, PIC16F63 Flash)
+            Case _Code                        ' CP only (e.g, PIC16F63 Flash)
                 If (CP > 0) And ((CfgH(0) * 256 + CfgL(0)) And CP) <> CP Then
                     txt = "プログラムメモリはコードプロテクトされています！"
                     UpdateInfo(_Yellow) : Return True
                 End If
-            Case &H40S                        ' CPD only (e.g, PIC16F62 EEPROM
+            Case _DataEE                      ' CPD only (e.g, PIC16F62 EEPROM
                 If (CPD > 0) And ((CfgH(0) * 256 + CfgL(0)) And CPD) <> CPD Then
                     txt = "データEEPROMはコードプロテクトされています！"
                     UpdateInfo(_Yellow) : Return True
