@@ -693,9 +693,9 @@ Public Class Main
     Sub GetConfigBitGroupName()
 
         Dim NumGroup As Integer                       ' 文字の変換
-        Dim BitStr As String
+        Dim 順番 As String
 
-        Dim GroupName As String
+        Dim BitStr As String
 
         Try
             ' Columns of each CfgWord row as used here: 0 register name, 1 group number starting
@@ -712,10 +712,9 @@ Public Class Main
 
                 CfgBitNameJP = CfgWord(i, 3)
 
-                GroupName = CfgWord(i, 6)
-                BitStr = ""
+                BitStr = CfgWord(i, 6)
 
-                BitStr = CfgWord(i, 9)
+                順番 = CfgWord(i, 9)
 
                 Select Case CfgRegName                          ' コンフィグワード計算
 
@@ -725,7 +724,7 @@ Public Class Main
                         ' ends as the sum of all default field values. With defaults &H0004 and
                         ' &H0018 it becomes &H001C. tmpConfig1 is reset only in ClearBuffer, so
                         ' this loop must run once per clear.
-                        If BitStr = "0" Then
+                        If 順番 = "0" Then
                             tmpConfig1 = tmpConfig1 + Val(CfgWord(i, 8))
                         End If
                         defConfig1 = tmpConfig1
@@ -736,7 +735,7 @@ Public Class Main
 
                     Case "CONFIG2"      ' CONFIG2
 
-                        If BitStr = "0" Then
+                        If 順番 = "0" Then
                             tmpConfig2 = tmpConfig2 + Val(CfgWord(i, 8))
                         End If
                         defConfig2 = Val(CfgWord(i, 5)) + tmpConfig2
@@ -745,9 +744,7 @@ Public Class Main
 
                 End Select
 
-                ' BitStr carries column 9, the order flag, and GroupName carries column 6, the
-                ' option text. SetConfigCB receives them as 順番 and BitStr.
-                Call SetConfigCB(NumGroup, BitStr, GroupName)   ' コンボボックスにItemをセットする
+                Call SetConfigCB(NumGroup, 順番, BitStr)   ' コンボボックスにItemをセットする
 
             Next
 
