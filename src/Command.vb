@@ -969,10 +969,10 @@ Module Command
 
     ' ********** for Basic *********************************************************************
     Public Function ProgCycleBB_1(ByVal ワード As Short, ByVal MemType As String, ByVal PayLoad As Boolean, ByVal NeedIncrement As Boolean) As Boolean
-        ' Builds the whole write cycle in FT_Out_Buffer, with waittime as the running index, and
+        ' Builds the whole write cycle in FT_Out_Buffer, with PulseCount as the running index, and
         ' sends it in one write. Example with payload, ProgCycle 0 and increment: 12 + 32 + 12 +
         ' TprogTmp + 12 bytes, so TprogTmp 2000 gives 2068.
-        Dim waittime, TprogTmp As Integer
+        Dim PulseCount, TprogTmp As Integer
 
         If (MemType = "P") Then
             TprogTmp = Tprog
@@ -988,51 +988,51 @@ Module Command
         End If
 
         'LoadData proc
-        waittime = 0
+        PulseCount = 0
 
         ' ********** Set Input Data *********************************************************************
         If (PayLoad = True) Then
             If (MemType = "D") Then
-                waittime = SendDataBB(LoadData, 6, waittime)
-                waittime = SendDataBB(ワード, 14, waittime)
+                PulseCount = SendDataBB(LoadData, 6, PulseCount)
+                PulseCount = SendDataBB(ワード, 14, PulseCount)
             Else
-                waittime = SendDataBB(LoadProg, 6, waittime)
-                waittime = SendDataBB(ワード, 14, waittime)
+                PulseCount = SendDataBB(LoadProg, 6, PulseCount)
+                PulseCount = SendDataBB(ワード, 14, PulseCount)
             End If
         End If
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
             Case BeginOnly
-                waittime = SendDataBB(BeginProg, 6, waittime)
-                waittime = WaitUsBB(TprogTmp, waittime)
+                PulseCount = SendDataBB(BeginProg, 6, PulseCount)
+                PulseCount = WaitUsBB(TprogTmp, PulseCount)
             Case Begin_Wait_End
-                waittime = SendDataBB(BeginProgOnly, 6, waittime)
-                waittime = WaitUsBB(TprogTmp, waittime)
-                waittime = SendDataBB(EndProgCmd, 6, waittime)
+                PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)
+                PulseCount = WaitUsBB(TprogTmp, PulseCount)
+                PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)
             Case Begin_Both
                 If ((MemType = "U") Or (MemType = "C")) Then
-                    waittime = SendDataBB(BeginProg, 6, waittime)
-                    waittime = WaitUsBB(TprogTmp, waittime)
+                    PulseCount = SendDataBB(BeginProg, 6, PulseCount)
+                    PulseCount = WaitUsBB(TprogTmp, PulseCount)
                 Else
-                    waittime = SendDataBB(BeginProgOnly, 6, waittime)
-                    waittime = WaitUsBB(TprogTmp, waittime)
-                    waittime = SendDataBB(EndProgCmd, 6, waittime)
+                    PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)
+                    PulseCount = WaitUsBB(TprogTmp, PulseCount)
+                    PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)
                 End If
         End Select
 
         ' ********** Increment Procedure *********************************************************************
         If (NeedIncrement = True) Then
-            waittime = SendDataBB(Increment, 6, waittime)
+            PulseCount = SendDataBB(Increment, 6, PulseCount)
         End If
         ' The same count is read back after writing.
-        Write_Data_Bytes(waittime)
-        Read_Data_Bytes(waittime)
+        Write_Data_Bytes(PulseCount)
+        Read_Data_Bytes(PulseCount)
     End Function
 
     Public Function ProgCycleBB_2(ByVal ワード As Short, ByVal MemType As String, ByVal PayLoad As Boolean, ByVal NeedIncrement As Boolean) As Boolean
         ' Same buffer sequence and byte count as ProgCycleBB_1.
-        Dim TprogTmp, waittime As Integer
+        Dim TprogTmp, PulseCount As Integer
 
         If (MemType = "P") Then
             TprogTmp = Tprog
@@ -1048,45 +1048,45 @@ Module Command
         End If
 
         'LoadData proc
-        waittime = 0
+        PulseCount = 0
 
         ' ********** Set Input Data *********************************************************************
         If (PayLoad = True) Then
             If (MemType = "D") Then
-                waittime = SendDataBB(LoadData, 6, waittime)
-                waittime = SendDataBB(ワード, 14, waittime)
+                PulseCount = SendDataBB(LoadData, 6, PulseCount)
+                PulseCount = SendDataBB(ワード, 14, PulseCount)
             Else
-                waittime = SendDataBB(LoadProg, 6, waittime)
-                waittime = SendDataBB(ワード, 14, waittime)
+                PulseCount = SendDataBB(LoadProg, 6, PulseCount)
+                PulseCount = SendDataBB(ワード, 14, PulseCount)
             End If
         End If
 
         ' ********** Case of ProgCycle *********************************************************************
         Select Case ProgCycle
             Case BeginOnly
-                waittime = SendDataBB(BeginProg, 6, waittime)
-                waittime = WaitUsBB(TprogTmp, waittime)
+                PulseCount = SendDataBB(BeginProg, 6, PulseCount)
+                PulseCount = WaitUsBB(TprogTmp, PulseCount)
             Case Begin_Wait_End
-                waittime = SendDataBB(BeginProgOnly, 6, waittime)
-                waittime = WaitUsBB(TprogTmp, waittime)
-                waittime = SendDataBB(EndProgCmd, 6, waittime)
+                PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)
+                PulseCount = WaitUsBB(TprogTmp, PulseCount)
+                PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)
             Case Begin_Both
                 If ((MemType = "U") Or (MemType = "C")) Then
-                    waittime = SendDataBB(BeginProg, 6, waittime)
-                    waittime = WaitUsBB(TprogTmp, waittime)
+                    PulseCount = SendDataBB(BeginProg, 6, PulseCount)
+                    PulseCount = WaitUsBB(TprogTmp, PulseCount)
                 Else
-                    waittime = SendDataBB(BeginProgOnly, 6, waittime)
-                    waittime = WaitUsBB(TprogTmp, waittime)
-                    waittime = SendDataBB(EndProgCmd, 6, waittime)
+                    PulseCount = SendDataBB(BeginProgOnly, 6, PulseCount)
+                    PulseCount = WaitUsBB(TprogTmp, PulseCount)
+                    PulseCount = SendDataBB(EndProgCmd, 6, PulseCount)
                 End If
         End Select
 
         ' ********** Increment Procedure *********************************************************************
         If (NeedIncrement = True) Then
-            waittime = SendDataBB(Increment, 6, waittime)
+            PulseCount = SendDataBB(Increment, 6, PulseCount)
         End If
-        Write_Data_Bytes(waittime)
-        Read_Data_Bytes(waittime)
+        Write_Data_Bytes(PulseCount)
+        Read_Data_Bytes(PulseCount)
     End Function
 
 #End Region
