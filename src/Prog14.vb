@@ -366,7 +366,7 @@ EndReadProgram:
         ' OSCCAL値を読み取る
         If Cal1Addr > 0 And Cal1Addr < 8192 Then
             ' A Cal1Addr from 1 to 8191 is a program-memory address. Its word, as just read,
-            ' becomes Osccal1 and the bufOsccal1 backup that RestoreOSACAL14 writes back;
+            ' becomes Osccal1 and the bufOsccal1 backup that RestoreOSCCAL14 writes back;
             ' addresses of 8192 and up are filled by ReadConfigurationMemory14 instead.
             OsccalL = CodeInDev(Cal1Addr * 2)
             OsccalH = CodeInDev(Cal1Addr * 2 + 1)
@@ -561,7 +561,7 @@ EndReadProgram:
 
         '****** Ending Program Mode *******
         エンド()
-        ' Kept as the 14-bit value in bufOsccal1, the source RestoreOSACAL14 writes back.
+        ' Kept as the 14-bit value in bufOsccal1, the source RestoreOSCCAL14 writes back.
         bufOsccal1 = ((Osccal1H * 256) + Osccal1L) And &H3FFFS
         If Cal1Addr = CodeSize Then
             ' When the value sits at the last program word, its high byte must read 34h. For
@@ -651,7 +651,7 @@ EndReadProgram:
     '------------------------------------------------------------------------------
     '   Restore original Oscillator calibration value that is writen at Code Size Address (PIC14 series)
     '------------------------------------------------------------------------------
-    Function RestoreOSACAL14() As Boolean
+    Function RestoreOSCCAL14() As Boolean
 
         ' Writes the oscillator calibration word back after an erase. Program-memory addresses (1
         ' to 8191) always write: either the saved bufOsccal1, or tempOsccal1 when ChangeCalValue
@@ -903,9 +903,9 @@ EndReadProgram:
                         MsgBox(txt, vbExclamation)
 
                         ProgBarStop()
-                        ' RestoreOSACAL14 opens its own programming session, which is why
+                        ' RestoreOSCCAL14 opens its own programming session, which is why
                         ' programming mode is closed first.
-                        RestoreOSACAL14()    ' 消去した廣周波数校正値を復元する
+                        RestoreOSCCAL14()    ' 消去した廣周波数校正値を復元する
                         Exit Sub
                     End If
                 End If
