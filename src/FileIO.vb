@@ -7,7 +7,6 @@ Module FileIO
         Dim bBuffer As Byte
         Dim i As Integer
         Dim LineCount As Integer = 0
-        Dim bResult As Boolean
         Dim dBaseAddress As Integer
         Dim BinNumber As Integer, dAddr As Integer, RecType As Integer
         Dim HexNumData As String
@@ -120,20 +119,20 @@ Module FileIO
 
             ' Each word is high*256+low, cut to 14 bits. For example, FFh and FFh give FFFFh,
             ' which becomes 3FFFh.
-            UserID1_Hex = (CInt(UserID(1)) * 256 + CInt(UserID(0))) And &H3FFF
-            UserID2_Hex = (CInt(UserID(3)) * 256 + CInt(UserID(2))) And &H3FFF
-            UserID3_Hex = (CInt(UserID(5)) * 256 + CInt(UserID(4))) And &H3FFF
-            UserID4_Hex = (CInt(UserID(7)) * 256 + CInt(UserID(6))) And &H3FFF
+            UserID1_Hex = (UserID(1) * 256 + UserID(0)) And &H3FFF
+            UserID2_Hex = (UserID(3) * 256 + UserID(2)) And &H3FFF
+            UserID3_Hex = (UserID(5) * 256 + UserID(4)) And &H3FFF
+            UserID4_Hex = (UserID(7) * 256 + UserID(6)) And &H3FFF
             UserID1 = UserID1_Hex
             UserID2 = UserID2_Hex
             UserID3 = UserID3_Hex
             UserID4 = UserID4_Hex
 
             'Config1のチェック
-            If (CInt(MainH.CfgH(0)) * 256 + CInt(MainH.CfgL(0))) <> 0 Then
-                HexConfig1 = CInt(MainH.CfgH(0)) * 256 + CInt(MainH.CfgL(0))
+            If (MainH.CfgH(0) * 256 + MainH.CfgL(0)) <> 0 Then
+                HexConfig1 = MainH.CfgH(0) * 256 + MainH.CfgL(0)
                 MainH.Config1 = HexConfig1
-            ElseIf (CInt(MainH.CfgH(0)) * 256 + CInt(MainH.CfgL(0))) = 0 And bConfigExist = False Then
+            ElseIf (MainH.CfgH(0) * 256 + MainH.CfgL(0)) = 0 And bConfigExist = False Then
                 txt = "Hexファイル中にコンフィグワードがふくまれていません。"
                 UpdateInfo(_Yellow)
                 MsgBox(txt, vbExclamation)
@@ -144,10 +143,10 @@ Module FileIO
             End If
 
             'Config2のチェック
-            If (CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) <> 0 Then
-                HexConfig2 = CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))
+            If (MainH.CfgH(1) * 256 + MainH.CfgL(1)) <> 0 Then
+                HexConfig2 = MainH.CfgH(1) * 256 + MainH.CfgL(1)
                 MainH.Config2 = HexConfig2
-            ElseIf ((CInt(MainH.CfgH(1)) * 256 + CInt(MainH.CfgL(1))) = 0 And MainH.Cfg2Addr <> 0 And bConfig2Exist = False) Then
+            ElseIf ((MainH.CfgH(1) * 256 + MainH.CfgL(1)) = 0 And MainH.Cfg2Addr <> 0 And bConfig2Exist = False) Then
                 HexConfig2 = &H3FFF
                 txt = "Hexファイル中にコンフィグワード２がふくまれていません。"
                 UpdateInfo(_Yellow)
@@ -187,7 +186,6 @@ Module FileIO
         Dim address As Integer
         Dim LineString As String
         Dim ResultW As Boolean
-        Dim aa As Integer
         Dim recordtype As String
         Dim ByteCount As String
         Dim chksum As Integer
@@ -215,7 +213,6 @@ Module FileIO
                         PrintLine(1, ":02000004" + Dec2Hex(Int(address / 65536 And 65535), 4) + Dec2Hex(256 - ((1 + 2 + 2 + 1) + (address / 65536 And 65535)) And 255, 2))
                     End If
                 End If
-                aa = address - 65536
                 ByteCount = "10"
                 recordtype = "00"
                 LineString = ""
@@ -230,7 +227,7 @@ Module FileIO
                 ' the data. The low byte of that sum is negated.
                 chksum = CType("&H" & ByteCount, Integer) + (Int(address / 256) And 255) + (address And 255) + CType("&H" & recordtype, Integer)
                 For i = address To address + 15
-                    dataline = dataline + Dec2Hex(Val(Code(i)), 2)
+                    dataline = dataline + Dec2Hex(Code(i), 2)
                     chksum = chksum + Code(i)
                 Next
                 ' Rows of all-erased words (3FFFh, written FF 3F) are left out to shorten the
@@ -268,7 +265,7 @@ Module FileIO
                     LineString = ":" & ByteCount & csaddress & recordtype
                     chksum = CType("&H" & ByteCount, Integer) + (Int((address * 2 + (DataMemAdr - aaa) * 2) / 256) And 255) + (address * 2 + (DataMemAdr - aaa) * 2 And 255) + CType("&H" & recordtype, Integer)
                     For i = 0 To 7
-                        dataline = dataline + Dec2Hex(Val(EEData(address + i)), 2) + "00"
+                        dataline = dataline + Dec2Hex(EEData(address + i), 2) + "00"
                         chksum = chksum + EEData(address + i)
                     Next
                     ' Not then +1 forms the two's complement of the sum's low byte.
