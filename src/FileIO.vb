@@ -239,31 +239,31 @@ Module FileIO
                 End If
             Next
 
-            Dim aaa As Integer = 0
+            Dim SegmentStart As Integer = 0
             ' User IDs above word 32767 lie past 64 KB, so the upper address 1 is set. Then 8000h
             ' words are subtracted from the EEPROM, config and user ID addresses, so all must sit in
             ' that same segment.
             If UserIDadr > 32767 Then
                 PrintLine(1, ":020000040001F9")
-                aaa = &H8000
+                SegmentStart = &H8000
             Else
-                aaa = 0
+                SegmentStart = 0
             End If
 
             If DataSize > 0 Then
                 ' Eight data bytes per record, each padded with a 00 high byte, make 16 HEX bytes.
-                ' Records start at byte address (DataMemAdr - aaa) * 2, where ImportHexFile reads them
-                ' (4200h for the PIC16F84A), and advance by two per data byte.
+                ' Records start at byte address (DataMemAdr - SegmentStart) * 2, where ImportHexFile reads
+                ' them (4200h for the PIC16F84A), and advance by two per data byte.
                 For address = 0 To DataSize Step 8
                     ByteCount = "10"
                     recordtype = "00"
                     LineString = ""
                     dataline = ""
                     cs = "" : chksum = 0
-                    csaddress = Dec2Hex(address * 2 + (DataMemAdr - aaa) * 2, 4)
+                    csaddress = Dec2Hex(address * 2 + (DataMemAdr - SegmentStart) * 2, 4)
 
                     LineString = ":" & ByteCount & csaddress & recordtype
-                    chksum = CType("&H" & ByteCount, Integer) + (Int((address * 2 + (DataMemAdr - aaa) * 2) / 256) And 255) + (address * 2 + (DataMemAdr - aaa) * 2 And 255) + CType("&H" & recordtype, Integer)
+                    chksum = CType("&H" & ByteCount, Integer) + (Int((address * 2 + (DataMemAdr - SegmentStart) * 2) / 256) And 255) + (address * 2 + (DataMemAdr - SegmentStart) * 2 And 255) + CType("&H" & recordtype, Integer)
                     For i = 0 To 7
                         dataline = dataline + Dec2Hex(EEData(address + i), 2) + "00"
                         chksum = chksum + EEData(address + i)
@@ -282,26 +282,26 @@ Module FileIO
             ByteCount = "02"
             recordtype = "00"
             LineString = ""
-            csaddress = Dec2Hex(2 * (Cfg1Addr - aaa), 4)
+            csaddress = Dec2Hex(2 * (Cfg1Addr - SegmentStart), 4)
             dataline = Dec2Hex(Config1, 4)
             ' Dec2Hex gives the high byte first; the halves are swapped so the low byte is written
             ' at the even address.
             dataline = Mid(dataline, 3, 2) & Mid(dataline, 1, 2)
 
             chksum = (Int(Config1 / 256) And 255) + (Config1 And 255)
-            chksum = chksum + CType("&H" & ByteCount, Integer) + (Int((2 * (Cfg1Addr - aaa)) / 256) And 255) + (2 * (Cfg1Addr - aaa) And 255) + CType("&H" & recordtype, Integer)
+            chksum = chksum + CType("&H" & ByteCount, Integer) + (Int((2 * (Cfg1Addr - SegmentStart)) / 256) And 255) + (2 * (Cfg1Addr - SegmentStart) And 255) + CType("&H" & recordtype, Integer)
             cs = Dec2Hex((256 - (chksum And 255)) And 255, 2)
             LineString = ":" & ByteCount & csaddress & recordtype & dataline & cs
             PrintLine(1, LineString)
 
             If Cfg2Addr > 0 Then
                 LineString = ""
-                csaddress = Dec2Hex(2 * (Cfg2Addr - aaa), 4)
+                csaddress = Dec2Hex(2 * (Cfg2Addr - SegmentStart), 4)
                 dataline = Dec2Hex(Config2, 4)
                 dataline = Mid(dataline, 3, 2) & Mid(dataline, 1, 2)
 
                 chksum = (Int(Config2 / 256) And 255) + (Config2 And 255)
-                chksum = chksum + CType("&H" & ByteCount, Integer) + (Int((2 * (Cfg2Addr - aaa)) / 256) And 255) + (2 * (Cfg2Addr - aaa) And 255) + CType("&H" & recordtype, Integer)
+                chksum = chksum + CType("&H" & ByteCount, Integer) + (Int((2 * (Cfg2Addr - SegmentStart)) / 256) And 255) + (2 * (Cfg2Addr - SegmentStart) And 255) + CType("&H" & recordtype, Integer)
                 cs = Dec2Hex((256 - (chksum And 255)) And 255, 2)
                 LineString = ":" & ByteCount & csaddress & recordtype & dataline & cs
                 PrintLine(1, LineString)
@@ -312,9 +312,9 @@ Module FileIO
             LineString = ""
             dataline = ""
             cs = "" : chksum = 0
-            csaddress = Dec2Hex(2 * (UserIDadr - aaa), 4)
+            csaddress = Dec2Hex(2 * (UserIDadr - SegmentStart), 4)
             LineString = ":" & ByteCount & csaddress & recordtype
-            chksum = CType("&H" & ByteCount, Integer) + (Int(2 * (UserIDadr - aaa) / 256) And 255) + (2 * (UserIDadr - aaa) And 255) + CType("&H" & recordtype, Integer)
+            chksum = CType("&H" & ByteCount, Integer) + (Int(2 * (UserIDadr - SegmentStart) / 256) And 255) + (2 * (UserIDadr - SegmentStart) And 255) + CType("&H" & recordtype, Integer)
             For address = 0 To 2 * UserIDsize - 1
                 dataline = dataline + Dec2Hex(UserID(address), 2)
                 chksum = chksum + UserID(address)
