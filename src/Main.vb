@@ -1135,9 +1135,9 @@ Public Class Main
         ' In the robot-car modes only the configured device stays enabled in the menu. If that
         ' name is not among the 26 entries, every entry is disabled and the current device is left
         ' unchanged.
-        If CStr(DEN2JDMDEVNAME) <> "" Then
+        If DEN2JDMDEVNAME <> "" Then
             For i = 0 To 25                                     ' すべてのメニューをスキャン
-                If CStr(Dev(i).Text) = DEN2JDMDEVNAME Then
+                If Dev(i).Text = DEN2JDMDEVNAME Then
                     MainH.DevName = DEN2JDMDEVNAME              ' 成功したら取得マイコンを dev にする
                     Dev(i).Enabled = True
                     Call DeviceSelected(MainH.DevName)
@@ -1149,7 +1149,7 @@ Public Class Main
             DEN2JDMDEVNAME = "PIC16F84A"                        ' デフォルト値
 
             For i = 0 To 25                                     ' すべてのメニューをスキャン
-                If CStr(Dev(i).Text) = DEN2JDMDEVNAME Then
+                If Dev(i).Text = DEN2JDMDEVNAME Then
                     MainH.DevName = DEN2JDMDEVNAME              ' 成功したら取得マイコンを dev にする
                     Dev(i).Enabled = True
                     Call DeviceSelected(MainH.DevName)
@@ -1192,9 +1192,9 @@ Public Class Main
         '-----------------------
         Dim i As Integer
 
-        If CStr(DEN2USBDEVNAME) <> "" Then
+        If DEN2USBDEVNAME <> "" Then
             For i = 0 To 25                                     ' すべてのメニューをスキャン
-                If CStr(Dev(i).Text) = DEN2USBDEVNAME Then
+                If Dev(i).Text = DEN2USBDEVNAME Then
                     MainH.DevName = DEN2USBDEVNAME              ' 成功したら取得マイコンを dev にする
                     Dev(i).Enabled = True
                     Call DeviceSelected(MainH.DevName)
@@ -1206,7 +1206,7 @@ Public Class Main
             DEN2USBDEVNAME = "PIC16F1827"                       ' デフォルト値
 
             For i = 0 To 25                                     ' すべてのメニューをスキャン
-                If CStr(Dev(i).Text) = DEN2USBDEVNAME Then
+                If Dev(i).Text = DEN2USBDEVNAME Then
                     MainH.DevName = DEN2USBDEVNAME              ' 成功したら取得マイコンを dev にする
                     Dev(i).Enabled = True
                     Call DeviceSelected(MainH.DevName)
@@ -1257,7 +1257,7 @@ Public Class Main
 
             Dev(i).Enabled = True                                   ' すべて有効に
 
-            If CStr(Dev(i).Text) = DevName Then
+            If Dev(i).Text = DevName Then
                 Call DeviceSelected(DevName)
             Else
                 Dev(i).Checked = False                              ' 該当デバイス以外のチェックマークを外す
@@ -1300,14 +1300,14 @@ Public Class Main
 
             ' In this mode the entry named DEN2JDMDEVNAME is disabled and unchecked, and all other
             ' entries are enabled.
-            If CStr(Dev(i).Text) = DEN2JDMDEVNAME Then
+            If Dev(i).Text = DEN2JDMDEVNAME Then
                 Dev(i).BackColor = Color.Honeydew
                 Dev(i).Enabled = False
                 Dev(i).Checked = False
             Else
                 Dev(i).Enabled = True
 
-                If CStr(Dev(i).Text) = DevName Then
+                If Dev(i).Text = DevName Then
                     Call DeviceSelected(DevName)
                 Else
                     Dev(i).Checked = False                      ' 該当デバイス以外のチェックマークを外す
@@ -1333,7 +1333,7 @@ Public Class Main
         '--------------
         For i = 0 To 25
 
-            If CStr(Dev(i).Text) <> CStr(MenuTextName) Then                 ' メニュー名が一致しなかった場合
+            If Dev(i).Text <> MenuTextName Then                                 ' メニュー名が一致しなかった場合
 
                 Dev(i).BackColor = Color.Honeydew
                 Dev(i).Checked = False
@@ -1360,7 +1360,7 @@ Public Class Main
         '--------------
         For i = 0 To 25
 
-            If CStr(Dev(i).Text) = CStr(sDevName) Then                      ' メニュー名が一致した場合
+            If Dev(i).Text = sDevName Then                                      ' メニュー名が一致した場合
 
                 MainH.DevName = sDevName
                 LabelDeviceName.Text = MainH.DevName
@@ -1887,8 +1887,6 @@ Public Class Main
     '=====================================================================
     Public Function Preparation(ByVal bFile As Boolean) As Boolean
 
-        Dim FT_info As Boolean
-
         ' Checks run in this order and stop at the first failure, each leaving its message in
         ' Info: device, then hex file when bFile is True, then programmer, then port or FT232R.
         If (DevName = "") Then
@@ -1956,8 +1954,7 @@ Public Class Main
         If (ProgType = 16) Then                         ' FT232R
 
             ' FTDIチップの検索
-            FT_info = Search_FTDI_Chip()
-            If Not FT_info Then Return False
+            If Not Search_FTDI_Chip() Then Return False
 
             ' FT_Create_DeviceInfoList関数を呼び出して、
             ' LstDevsメンバー関数で見つかったデバイスの数をFT_Device_Countに格納する。
@@ -2373,10 +2370,7 @@ Public Class Main
         ' ErrorFlag counts failed sections. Every section is compared even after one fails, so
         ' each can report its own result.
         Dim ErrorFlag As Integer = 0
-        Dim i, j As Integer
         '-----------------------
-        i = 0
-        j = 0
         ''''''''''''''''''''''''''''''
         If ProgType = 16 Or _
            ProgType = 32 Then
@@ -2461,13 +2455,11 @@ Public Class Main
     Public Sub UpdateCodeWindow()          ' データグリッドビューに表示
         Dim colStr(15) As String
         Dim asciiStr As String
-        Dim codeNumber As Integer = 0
         ' j runs on across rows and is never reset inside the loop; it starts at 0 on each call.
         Dim j, rowNum, ColNum As Integer
         Dim hexStr As String
         Dim i As Integer
         Dim rowAdd As String
-        Dim blancStr As String = ""
 
         With DataGridCode
 
@@ -2578,7 +2570,6 @@ Public Class Main
 
         Dim hexStr As String
         Dim colStr(16) As String
-        Dim codeNumber As Integer = 0
         Dim j, rowNum, ColNum As Integer
         Dim asciiStr As String = ""
         Dim rowAdd As String
