@@ -119,7 +119,7 @@ Module Command
         ' in 16 cycles. Any other Len writes nothing and returns StartPoint.
         Dim Tmpdata As Integer = data
         Dim CycleNum As Integer
-        Dim i, retpoint As Integer
+        Dim i As Integer
         Select Case Len
             Case 6
                 Tmpdata = data And &H3F
@@ -147,8 +147,7 @@ Module Command
         Next
         ' Each cycle takes two bytes, clock high then clock low, so a command advances the index
         ' by 12 and a word by 32.
-        retpoint = StartPoint + 2 * CycleNum
-        Return retpoint
+        Return StartPoint + 2 * CycleNum
     End Function
 
     ' ********** Wait Procedure *********************************************************************
@@ -159,15 +158,13 @@ Module Command
             Return 0
         End If
         ' ********** Output ' Clock(Hi->Low) *********************************************************************
-        Dim i, retpoint As Integer
-        retpoint = 0
+        Dim i As Integer
         ' One buffer byte per wait unit, with clock and data low. Example: iWait 4000 adds 4000
         ' bytes.
         For i = 0 To iWait - 1
             FT_Out_Buffer(i + StartPoint) = _VPP + _PGC_Lo + _PGD_Lo
         Next
-        retpoint = StartPoint + iWait
-        Return retpoint
+        Return StartPoint + iWait
     End Function
 
     ' ********** Send ICSP Command *********************************************************************

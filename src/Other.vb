@@ -93,9 +93,9 @@ Module Other
         データ = Mid(データビット, 1, 8)
         データ2 = Mid(データビット, 9, 8)
         d1 = Convert.ToInt16(データ, 2)
-        Msb = CByte(Val(d1))
+        Msb = CByte(d1)
         d1 = Convert.ToInt16(データ2, 2)
-        Lsb = CByte(Val(d1))
+        Lsb = CByte(d1)
 
     End Sub
 

@@ -838,7 +838,7 @@ EndReadProgram:
             For i = HighWordLimit * 2 To 0 Step -2
                 buf = ""
                 For j = i To i + 1
-                    buf = buf & Dec2Hex(Val(Code(j)), 2)
+                    buf = buf & Dec2Hex(Code(j), 2)
                 Next
 
                 If buf <> "FF3F" Then HighWordLimit = i / 2 : Exit For
