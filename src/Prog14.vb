@@ -378,13 +378,13 @@ EndReadProgram:
         エンド()
 
         ' Programming mode is closed before the configuration read, which opens its own session.
-        ' That read runs with CheckID False (0), so no device ID mismatch is reported from here.
+        ' That read runs with CheckID False, so no device ID mismatch is reported from here.
         txt = "プログラムメモリを読み取りました。" : UpdateInfo(_Azure)
 
         '-----------------------------------------------------------
         ' 2. Read configuration memory
         '-----------------------------------------------------------
-        If ReadConfigurationMemory14(0) <> True Then
+        If ReadConfigurationMemory14(False) <> True Then
             Return False
         End If
 
@@ -788,9 +788,9 @@ EndReadProgram:
             Case Is >= 16
                 WriteFlashWords()
             Case 8
-                WriteFlashMemory_8(1)
+                WriteFlashMemory_8(True)
             Case 4
-                WriteFlashMemory_4(1)
+                WriteFlashMemory_4(True)
             Case 2
                 WriteFlashMemory_2()
             Case 1
@@ -997,12 +997,13 @@ EndReadProgram:
                 HexRead = CShort(FullHexData)
 
                 ' This path sends 3FFFh words as well; the blank skip exists only in the ICSPDAT
-                ' path. Every word but the last passes 1 as the last argument (increment the PC),
-                ' so the PC stays on HighWordLimit; the last word and the OSCCAL writes pass 0.
+                ' path. Every word but the last passes True as the last argument (increment the
+                ' PC), so the PC stays on HighWordLimit; the last word and the OSCCAL writes pass
+                ' False.
                 If i < HighWordLimit Then
-                    ProgCycleBB_1(HexRead, "P", 1, 1)         ' Write code memory
+                    ProgCycleBB_1(HexRead, "P", True, True)   ' Write code memory
                 Else
-                    ProgCycleBB_1(HexRead, "P", 1, 0)         ' Write code memory
+                    ProgCycleBB_1(HexRead, "P", True, False)  ' Write code memory
                 End If
 
             Next
@@ -1023,7 +1024,7 @@ EndReadProgram:
                 ' 周波数校正値を復元するとき・消すとき
                 If ChangeCalValue = False Then
                     bufOsccal1 = Osccal1    ' ファイルの開始時に読み取りしたOSCCAL値を復元する
-                    ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", 1, 0)
+                    ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True, False)
                     txt = "デフォルトの周波数校正値を復元しました。" : UpdateInfo(_Azure)
 
                     ' 周波数校正値を変更するとき
@@ -1033,7 +1034,7 @@ EndReadProgram:
                         tempOsccal1 = &H3480S
                     End If
                     bufOsccal1 = tempOsccal1
-                    ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", 1, 0)
+                    ProgCycleBB_1(CShort("&H" & Dec2Hex(bufOsccal1, 4)), "P", True, False)
                     txt = "オプションの指定にしたがって周波数校正値を変更しました。" : UpdateInfo(_Azure)
 
                 End If
@@ -1124,7 +1125,7 @@ EndReadProgram:
                         CommandLoadProg(HexRead)
                         ' Both words are in the latch; one programming cycle writes them, and the
                         ' increment after it moves the PC to the next pair.
-                        ProgCycle14(&H0S, "P", 0)         ' Write code memory
+                        ProgCycle14(&H0S, "P", False)     ' Write code memory
 
                         If CommandIncrement() = False Then
                             txt = "Incrementing PC error." : UpdateInfo(_Yellow)
@@ -1334,7 +1335,7 @@ EndReadProgram:
                             ByteCounter = ByteCounter + 2
                             CommandLoadProg(HexRead)
                         Next
-                        ProgCycle14(&H0S, "P", 0)         ' Write code memory
+                        ProgCycle14(&H0S, "P", False)     ' Write code memory
 
                         If CommandIncrement() = False Then
                             txt = "Incrementing PC error." : UpdateInfo(_Yellow)
@@ -1503,7 +1504,7 @@ EndReadProgram:
                             ByteCounter = ByteCounter + 2
                             CommandLoadProg(HexRead)
                         Next
-                        ProgCycle14(&H0S, "P", 0)         ' Write code memory
+                        ProgCycle14(&H0S, "P", False)     ' Write code memory
 
                         If CommandIncrement() = False Then
                             txt = "Incrementing PC error." : UpdateInfo(_Yellow)
@@ -1691,7 +1692,7 @@ EndReadProgram:
 
                         ' For PIC16F5XXX, 18Fsxx, 16F616/636, 16F61X & 16F72X
                         ' Writing program memory
-                        ProgCycle14(&H0S, "P", 0)         ' Write code memory
+                        ProgCycle14(&H0S, "P", False)     ' Write code memory
 
                         ' This increment after programming moves the PC from the block's last word
                         ' to the first word of the next block.
@@ -1826,7 +1827,7 @@ EndReadProgram:
                     ' データがFFhの場合は書き込まない
 
                     If EDL <> &HFFS Then
-                        If ProgCycleData14(EDL, 1) = False Then
+                        If ProgCycleData14(EDL, True) = False Then
                             エンド()
                             ProgBarStop()
                             txt = Dec2Hex(n, 3) & "h番地でデータEEPROMの書き込みに失敗しました！" : UpdateInfo(_OrangeRed)
@@ -1859,7 +1860,7 @@ EndReadProgram:
                     EDL = (EEData(n) And &HFFS)
 
                     If EDL <> &HFFS Then 'FFhは書き込まない
-                        ProgCycleBB_1(EDL, "D", 1, 1)
+                        ProgCycleBB_1(EDL, "D", True, True)
                     Else
                         ' For a skipped FFh, CommandIncrementBB is sent in place of the write.
                         CommandIncrementBB()
