@@ -9,15 +9,11 @@ Module Prog14
         ' False when the user cancels, when programming mode can't be entered or when Load
         ' Configuration fails. The caller enters programming mode again afterwards.
         Dim ans As DialogResult
-        Dim CPCheck, DCheck As Boolean
-        CPCheck = False
-        DCheck = False
 
         txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
         If CP_CPD_Check(_Code) = True Then
-            CPCheck = True
             ' The main form is disabled while the confirmation box is open and re-enabled on both
             ' the cancel and the continue paths; any new exit here must re-enable it too.
             Main.Enabled = False
@@ -34,7 +30,6 @@ Module Prog14
         ' CP_CPD_Check enters and leaves programming mode itself, so each check is a separate
         ' session run before the erase starts.
         If CP_CPD_Check(_DataEE) = True Then
-            DCheck = True
             Main.Enabled = False
             ans = MsgBox("データEEPROMのコードプロテクトを解除します。" & vbCrLf _
                        & "その結果、データEEPROM内の全データは消去されます。" & vbCrLf _
@@ -87,15 +82,11 @@ Module Prog14
         ' on configuration offset 7. It returns False on cancel and on any programming-mode or
         ' command failure.
         Dim ans As DialogResult
-        Dim CPCheck, DCheck As Boolean
-        CPCheck = False
-        DCheck = False
 
         txt = DevName & " を消去しています。" : UpdateInfo(_LimeGreen)
 
         ' Code protection check...
         If CP_CPD_Check(_Code) = True Then
-            CPCheck = True
             Main.Enabled = False
             ans = MsgBox("プログラムメモリのコードプロテクトを解除します。" & vbCrLf _
                        & "その結果、プログラムメモリ内の全データは消去されます。" & vbCrLf _
@@ -114,7 +105,6 @@ Module Prog14
             ' PIC16F84A skips the data EEPROM protection prompt; every other device in this group
             ' is asked about CPD as well.
             If CP_CPD_Check(_DataEE) = True Then
-                DCheck = True
                 Main.Enabled = False
                 ans = MsgBox("データEEPROMのコードプロテクトを解除します。" & vbCrLf _
                            & "その結果、データEEPROM内の全データは消去されます。" & vbCrLf _
@@ -2019,7 +2009,7 @@ EndReadProgram:
     Function VerifyFlashMemory14() As Boolean
         ' Reads the device again and compares it word by word with Code, counting every mismatch.
         ' The read also refreshes Osccal1, the configuration registers and bufConfig1/bufConfig2.
-        Dim counter, PCount As Integer
+        Dim counter As Integer
         Dim DLsb As Integer
         Dim fault As Integer, HighWordLimit As Integer
         Dim Temp As Short
@@ -2034,7 +2024,6 @@ EndReadProgram:
         If Cal1Addr = CodeSize And Cal1Addr < 8192 Then _
             HighWordLimit = CodeSize - 1
 
-        PCount = 0
         ProgBarSet(0, HighWordLimit, 0, 5)
         For counter = 0 To HighWordLimit
             ' The progress bar runs backward, from HighWordLimit down to 0.
@@ -2105,9 +2094,7 @@ EndReadProgram:
     '   Verify Hex file with User ID location. (PIC14 series)
     '------------------------------------------------------------
     Function VerifyUserID14() As Boolean
-        Dim fault As Integer
         Dim m As Integer
-        fault = 0
         txt = "ユーザーIDロケーションの照合中……" : UpdateInfo(_Azure)
         If ReadConfigurationMemory14(False) = False Then Exit Function ' ここでのValueは読み取った値ではなく.hexファイルの値
 
@@ -2177,7 +2164,7 @@ EndReadProgram:
         ' Reads the whole device and stops at the first non-blank item, checking configuration
         ' words, user IDs, program memory and then data EEPROM. It returns True only when
         ' everything is blank.
-        Dim i, j As Integer, Temp As Integer
+        Dim i As Integer, Temp As Integer
 
         '************ check for Code Protection ************
         txt = DevName & " が空白かどうかを調べています。" : UpdateInfo(_Azure)
@@ -2222,7 +2209,6 @@ EndReadProgram:
         If Cal1Addr > 0 And Cal1Addr < 8192 Then CodeSize = CodeSize - 1
         ' CodeSize is one lower from here while the calibration word is excluded. Every exit after
         ' this point has to add the 1 back; the mismatch exit and the normal path both do.
-        j = 0
         ProgBarSet(0, CodeSize, 0, 6)
         For i = 0 To CodeSize
             ProgBarStart(i)
