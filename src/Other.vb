@@ -1,9 +1,9 @@
 Module Other
     Public StartTime As Double
 
-    Public Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef lpFrequency As Long) As Long
+    Public Declare Function QueryPerformanceCounter Lib "Kernel32" (ByRef lpPerformanceCount As Long) As Long
 
-    Public Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef lpPerformanceCount As Long) As Long
+    Public Declare Function QueryPerformanceFrequency Lib "Kernel32" (ByRef lpFrequency As Long) As Long
 
     ''' <summary>
     ''' Value must lie between the Minimum and Maximum set just above, or the ProgressBar throws
@@ -124,7 +124,7 @@ Module Other
         '　サポートされている場合は、この値が True となり、
         '　PCのハードウェアクロック値を1秒間に数えた時の値を得ることができます。
         '---------------------------------------------------------------------------------------------
-        Dim StartTime As Double, Temp As Double
+        Dim StartTime As Double, Frequency As Double
         Dim CurTime As Double
 
         Dim TimeDiff As Long
@@ -133,10 +133,10 @@ Module Other
         If (System.Diagnostics.Stopwatch.IsHighResolution = True) Then
 
             ' PCのハードウェアクロック値を1秒間にカウントした時の値を得る
-            QueryPerformanceFrequency(Temp)    'apiメソッドじゃもんね
+            QueryPerformanceFrequency(Frequency)    'apiメソッドじゃもんね
 
             ' 指定されたマイクロ秒数を、PCのクロック数に変換
-            TimeDiff = CLng(delay * Temp) \ 1000000
+            TimeDiff = CLng(delay * Frequency) \ 1000000
 
             ' スタート時のPCのハードウェアクロック数取得
             QueryPerformanceCounter(StartTime)   'apiメソッドじゃもんね
@@ -179,11 +179,11 @@ Module Other
     ''' " [ 1.500 秒 ]".
     ''' </summary>
     Public Function LapTime() As String
-        Dim StartTime As Double, time As Double
+        Dim CurTime As Double, time As Double
         Dim st As String
-        StartTime = DateTime.Now.Ticks
+        CurTime = DateTime.Now.Ticks
 
-        time = (StartTime - Other.StartTime) / 10000000
+        time = (CurTime - Other.StartTime) / 10000000
         st = " [ " & time.ToString("F3") & " 秒 ]"
         Return st
     End Function
