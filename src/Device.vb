@@ -77,7 +77,7 @@ Module Device
         Tera = 6000
         TprogLv = 2500
         TeraLv = 6000
-        EndProgCmd = &HA
+        EndProgCmd = EndProg_A
         ProgCycle = BeginOnly
         EraseAlgo = _16F1XXX
         CP = &H80
